@@ -1,0 +1,63 @@
+Partial Class FormMain
+	Inherits Syrivik.Windows.Forms.MdiParentForm
+
+  Friend WithEvents LineWidthToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents FillToolStripColorPicker As Syrivik.Windows.Forms.OfficePickers.ColorPicker.ToolStripColorPicker
+  Friend WithEvents EllipseStripButton1 As System.Windows.Forms.ToolStripButton
+  Friend WithEvents PropertiesToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents StatusBarPanelPositionLabel As System.Windows.Forms.StatusBarPanel
+  Friend WithEvents StatusBarPanelPosition As System.Windows.Forms.StatusBarPanel
+  Friend WithEvents StatusBarPanelPercent As System.Windows.Forms.StatusBarPanel
+  Friend WithEvents StatusBarPanelDimensionLabel As System.Windows.Forms.StatusBarPanel
+  Friend WithEvents StatusBarPanelDimension As System.Windows.Forms.StatusBarPanel
+  Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents SetBackObjectToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents RemoveBackObjectToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents CurvedTextToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents CurvedTextPositionToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents CurvedTextAngleToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripAlign As System.Windows.Forms.ToolStrip
+  Friend WithEvents CenterHorizontalToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents CenterVerticalToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents AlignFormatsLeftToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents AlignFormatsRightToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents AlignFormatsTopToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents AlignFormatsBottomToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents ShowGridToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents SnapToGridToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents PrintSetupToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents InsertDBFieldToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+  Friend WithEvents DummyDBToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents MaskToolStripSeparator As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents RectMaskToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents EllipseMaskToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents SerialNumberToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents DateFieldToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents SegmentToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents PolylineToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents PolygonToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents BarcodeToolStripButton As System.Windows.Forms.ToolStripButton
+
+  Friend WithEvents ToolStripDB As System.Windows.Forms.ToolStrip
+  Friend WithEvents DBSetupToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents MoveFirstToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents MovePreviousToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents MoveNextToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents MoveLastToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents HSForeStripColorPicker As Syrivik.Windows.Forms.OfficePickers.ColorPicker.ToolStripColorPicker
+  Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents LineSpacingToolStripLabel As System.Windows.Forms.ToolStripLabel
+  Friend WithEvents LineSpacingToolStripComboBox As System.Windows.Forms.ToolStripComboBox
+  Friend WithEvents ScanToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ImageToolStripSeparator As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents DynamicImageToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents MailToolStripButton As System.Windows.Forms.ToolStripButton
+  Friend WithEvents TimerSendMail As System.Windows.Forms.Timer
+  Friend WithEvents LightScribeToolStripButton As System.Windows.Forms.ToolStripButton
+End Class
