@@ -349,6 +349,8 @@ namespace Syrivik.Drawing.Drawing2D
     {
         OnTop = 0,
         Over = 1,
-        Below = 2
+        Below = 2,
+        Normal = 3,
+        Centered = 4
     }
 }

@@ -75,6 +75,9 @@ Public Class Math
             Me.B = B
             Me.Center = Center
         End Sub
+        Public Sub New(ByVal Rect As System.Drawing.RectangleF)
+            Me.New(New System.Drawing.PointF(Rect.X + Rect.Width / 2, Rect.Y + Rect.Height / 2), Rect.Width / 2, Rect.Height / 2)
+        End Sub
     End Structure
     Private Shared Function PointInEllipse(ByVal Point As System.Drawing.PointF, ByVal Ellipse As Ellipse) As Boolean
         ' Points on the boundary count as inside because of the <= 1.
