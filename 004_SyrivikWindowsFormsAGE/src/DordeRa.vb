@@ -60,7 +60,7 @@ Public Partial Class DordeRa
     End Property
     Public Shared ReadOnly Property AllEditors() As ArrayList
         Get
-            Return TorviTix.AllEditors()
+            Return TorviTix.AllEditors
         End Get
     End Property
 

@@ -30,6 +30,10 @@ Public Class AGEContext
     Millimeters = 2
     Inches = 3
     Points = 4
+    ''' <summary>
+    ''' Screen pixels of the work area at the current zoom; only WorldSize converts to it.
+    ''' </summary>
+    Pixel = 5
   End Enum
 
   Public Enum MeasurementUnits
@@ -125,6 +129,8 @@ Public Class AGEContext
       AddHandler Microsoft.Win32.SystemEvents.DisplaySettingsChanged, AddressOf SystemEvents_DisplaySettingsChanged
       ' Layout errors while attaching are ignored.
       Try
+        ' A context set up before it meets its control gets its page size on the canvas.
+        If mvar_enuMeasurementUnit <> MeasurementUnits.Undefined Then ResizeMySelf()
         ReflectSizeChanges()
         RefreshPanelBorder()
         RefreshWorkAreaBorder()
@@ -142,6 +148,44 @@ Public Class AGEContext
     Friend ZoomFactor As Double
     Friend PanelScrollPosition As System.Drawing.Point
   End Class
+
+  ''' <summary>
+  ''' The reverse of SetZoomAs. The scroll position is kept positive, as AutoScrollPosition takes it.
+  ''' </summary>
+  Public Function SaveZoom() As ZoomData
+    Dim objZ As New ZoomData
+    objZ.FitToWindow = mvar_blnFitToWindow
+    objZ.ZoomFactor = mvar_dblZoomFactor
+    If Me.Active Then objZ.PanelScrollPosition = New Point(-ThePanel.AutoScrollPosition.X, -ThePanel.AutoScrollPosition.Y)
+    Return objZ
+  End Function
+
+  ''' <summary>
+  ''' Sets the unit of the world coordinates. A custom unit brings its symbol and its size in
+  ''' hundredths of an inch. The page keeps its size, now given in the new unit.
+  ''' </summary>
+  Public Sub SetMeasurementUnit(ByVal enuMeasUnits As MeasurementUnits, Optional ByVal strSymbol As String = "", Optional ByVal dblWorldToHundredthInch As Double = 0)
+    mvar_enuMeasurementUnit = enuMeasUnits
+    mvar_strMeasurementUnitSymbol = strSymbol
+    If enuMeasUnits = MeasurementUnits.Custom Then
+      If dblWorldToHundredthInch > 0 Then mvar_dblWorldToHundredthInch = dblWorldToHundredthInch
+    ElseIf enuMeasUnits <> MeasurementUnits.Undefined Then
+      mvar_dblWorldToHundredthInch = WorldToHI(enuMeasUnits, 1)
+    End If
+    mvar_objWorldSize = New SizeF(mvar_objHISize.Width / mvar_dblWorldToHundredthInch, mvar_objHISize.Height / mvar_dblWorldToHundredthInch)
+  End Sub
+
+  ''' <summary>
+  ''' Sets the page size in world units; the zoom returns to 1 unless blnMaintainZoomFactor.
+  ''' </summary>
+  Public Sub SetWorldSize(ByVal objWorldSize As SizeF, Optional ByVal blnMaintainZoomFactor As Boolean = False)
+    mvar_objWorldSize = objWorldSize
+    If Me.Active Then
+      WorldSizeChanged(blnMaintainZoomFactor)
+    Else
+      mvar_objHISize = New SizeF(mvar_dblWorldToHundredthInch * objWorldSize.Width, mvar_dblWorldToHundredthInch * objWorldSize.Height)
+    End If
+  End Sub
 
   Dim mvar_enuMeasurementUnit As MeasurementUnits = MeasurementUnits.Undefined
   Dim mvar_strMeasurementUnitSymbol As String
@@ -316,7 +360,10 @@ Public Class AGEContext
   Optional ByVal blnFitToWindowWidth As Boolean = False _
   ) As SizeF
     Get
-      Return mvar_objWorldSize
+      If enuMeasUnits = AssignableMeasurementUnits.Pixel Then
+        Return New SizeF(mvar_objHISize.Width * mvar_dblZoomFactor * mvar_sngDpiX / 100.0#, mvar_objHISize.Height * mvar_dblZoomFactor * mvar_sngDpiY / 100.0#)
+      End If
+      Return New SizeF(HIToWorld(enuMeasUnits, mvar_objHISize.Width), HIToWorld(enuMeasUnits, mvar_objHISize.Height))
     End Get
   End Property
 

@@ -82,7 +82,7 @@ Imports J4L.RBarcode
         Dim curTextLine As AGETextLine, curTextPiece As AGETextPiece
         Dim sngMargin As Single = MarginWidth
 
-        Dim objfullPath As New GraphicsPath(FillMode.Winding), objRectF As RectangleF = New RectangleF(New PointF(0.0!, 0.0!), Bounds.Size)
+        Dim objfullPath As New Drawing2D.GraphicsPath(FillMode.Winding), objRectF As RectangleF = New RectangleF(New PointF(0.0!, 0.0!), Bounds.Size)
 
         If TextPosition = TextLayout.BelowCurve Then
             Dim sngDescentDistance As Single = 0.0!
@@ -139,7 +139,7 @@ Imports J4L.RBarcode
                 If (y = mvar_objTextLines(x).Pieces.Count - 1) And (x < lastLine) Then curText &= " "
                 sngRealLength = sngStartOffset
 
-                objfullPath = New GraphicsPath(FillMode.Winding)
+                objfullPath = New Drawing2D.GraphicsPath(FillMode.Winding)
                 sngEndOffset = CSng(objCT.GetPathText(objfullPath, curText, curTextPiece.Font, sngStartOffset, Syrivik.Drawing.Drawing2D.TextPosition.Centered))
                 sngStartOffset = sngEndOffset
 
@@ -166,7 +166,7 @@ Imports J4L.RBarcode
                 curTextPiece = mvar_objTextLines(x).Pieces(y)
                 curText = curTextPiece.DisplayText
                 If (y = mvar_objTextLines(x).Pieces.Count - 1) And (x < lastLine) Then curText &= " "
-                objfullPath = New GraphicsPath(FillMode.Winding)
+                objfullPath = New Drawing2D.GraphicsPath(FillMode.Winding)
                 sngStartOffset = CSng(objCT.GetPathText(objfullPath, curText, curTextPiece.Font, sngStartOffset, Syrivik.Drawing.Drawing2D.TextPosition.Centered))
                 curTextPiece.Path = objfullPath
 

@@ -46,7 +46,7 @@ Public Class AGEDrawableEllipse
     End Property
 
     Friend Overrides Function GetMaskPath() As Drawing2D.GraphicsPath
-        Dim p As New GraphicsPath
+        Dim p As New Drawing2D.GraphicsPath
         p.AddEllipse(Bounds)
         Return p
     End Function
@@ -133,6 +133,16 @@ Public MustInherit Class AGEDrawableDynamicImageBase
         End If
     End Sub
 End Class
+''' <summary>
+''' Where a dynamic image comes from, for AGEDrawableDynamicImage.SourceType: a file path, a
+''' path read from a database field, or an image stored in a database field.
+''' </summary>
+Public Enum SourceTypeEnum
+    AbsolutePath = 0
+    DBPath = 1
+    Blob = 2
+End Enum
+
 <Serializable()> _
 Public Class AGEDrawableDynamicImage
     Inherits AGEDrawableDynamicImageBase

@@ -185,7 +185,7 @@ Public Class TorviTixSerializer
             If mvar_objTarget Is Nothing Then
                 Return Nothing
             Else
-                Return mvar_objTarget.AllObjects()
+                Return mvar_objTarget.AllObjects
             End If
         End Get
     End Property
@@ -308,6 +308,14 @@ Public Class TorviTixSerializer
             mvar_objTargetToUnserialize = mvar_objTarget
             objRestoredObject = DirectCast(xmlSerializer.Deserialize(sr), TorviTixSerializer)
             sr.Close()
+            ' The unit and the page size (saved in millimeters) were read into the restored
+            ' object; they are applied to the context here.
+            With objRestoredObject
+                mvar_objTarget.SetMeasurementUnit(.mvar_enuMeasurementUnit, .mvar_strMeasurementUnitSymbol, .mvar_dblWorldToHundredthInch)
+                mvar_objTarget.SetWorldSize(New SizeF( _
+                    AGEContext.WorldToHI(AGEContext.AssignableMeasurementUnits.Millimeters, .mvar_dblWorldWidth) / mvar_objTarget.mvar_dblWorldToHundredthInch, _
+                    AGEContext.WorldToHI(AGEContext.AssignableMeasurementUnits.Millimeters, .mvar_dblWorldHeight) / mvar_objTarget.mvar_dblWorldToHundredthInch))
+            End With
             'done
             Return True
         Catch ex As Exception
@@ -428,7 +436,7 @@ Public Class TorviTixSerializer
     Public Property WorldWidth() As Single
         Get
             ' The width is always saved in millimeters, whatever unit the context is set to.
-            Return mvar_objTarget(AGEContext.AssignableMeasurementUnits.Millimeters).Width
+            Return mvar_objTarget.WorldSize(AGEContext.AssignableMeasurementUnits.Millimeters).Width
         End Get
         Set(ByVal Value As Single)
             mvar_dblWorldWidth = Value
@@ -438,7 +446,7 @@ Public Class TorviTixSerializer
     <XmlAttribute()> _
     Public Property WorldHeight() As Single
         Get
-            Return mvar_objTarget(AGEContext.AssignableMeasurementUnits.Millimeters).Height
+            Return mvar_objTarget.WorldSize(AGEContext.AssignableMeasurementUnits.Millimeters).Height
         End Get
         Set(ByVal Value As Single)
             mvar_dblWorldHeight = Value

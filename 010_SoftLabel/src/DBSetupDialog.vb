@@ -207,7 +207,10 @@ Public Class DBSetupDialog
             Dim oConn As New OdbcConnection(myConnectionStringBuilder.ConnectionString)
             oConn.Open()
 
-            Dim oTable As DataTable = oConn.GetSchema("Tables")
+            Dim oTable As New DataTable
+            ' Mono's ODBC has no schema collections: the standard catalog view lists the tables then.
+            Try : oTable = oConn.GetSchema("Tables") : Catch
+                Dim oAdapter As New OdbcDataAdapter("SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_TYPE = 'BASE TABLE' AND TABLE_SCHEMA NOT IN ('information_schema', 'pg_catalog')", oConn) : oAdapter.Fill(oTable) : End Try
             For Each oRow As DataRow In oTable.Rows
                 cboTableName.Items.Add(oRow.Item("TABLE_NAME"))
             Next

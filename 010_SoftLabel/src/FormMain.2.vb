@@ -243,10 +243,13 @@ repeat:
         Dim objForm As New Syrivik.Windows.Forms.PrintPreviewDialog
         With New Syrivik.Windows.Forms.FormPositionSerializer(objForm, "PrintPreviewDialog")
             objForm.Icon = Me.Icon
+            ' Mono's preview leaves its own controller on the document: each preview starts from the plain one.
+            Me.ThePrintDocument.PrintController = New StandardPrintController
             objForm.Document = Me.ThePrintDocument
             ' Retry from the dialog opens a fresh preview dialog on the same document.
             If objForm.ShowDialog() = DialogResult.Retry Then GoTo repeat
         End With
+        Me.ThePrintDocument.PrintController = New StandardPrintController
 
     End Sub
 

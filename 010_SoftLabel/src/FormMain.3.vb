@@ -474,7 +474,7 @@ SHOW_MANAGER:
         End If
 
         If (document.ActiveContext.SelectedObjects.Count > 0) Then
-            If (document.ActiveContext.InteractState = AGEContext.InteractStates.EditText) Then
+            If (document.ActiveContext.InteractState = AGEContext.InteractStates.TextEditing) Then
                 Help.ShowHelp(Me, My.Settings.HelpFile, HelpNavigator.Topic, "TextEditor.htm")
             Else
                 Help.ShowHelp(Me, My.Settings.HelpFile, HelpNavigator.Topic, "GraphicsEditor.htm")

@@ -227,7 +227,7 @@ Public Class FormProject
             ' While a barcode or text is being inserted, the insert buttons keep their checked
             ' state. In every other state all are unchecked.
             Select Case enuAge
-                Case AGEContext.InteractStates.InsertingBarcode, AGEContext.InteractStates.InsertingText
+                Case AGEContext.InteractStates.AddNewStart, AGEContext.InteractStates.AddNewResize
                 Case Else
                     ' Late bound: items without a Checked property, such as separators, throw and
                     ' are skipped.
@@ -321,7 +321,7 @@ Public Class FormProject
             .RemoveBackObjectToolStripButton.Enabled = blnEnabled
 
             'pulsanti testo
-            blnEnabled = (enuAge = AGEContext.InteractStates.InteractingCurvedText)
+            blnEnabled = (enuAge = AGEContext.InteractStates.TextEditing)
 
             ' The text formatting buttons are usable only in the InteractingCurvedText state.
             For Each objElement As Object In .ToolStripText.Items
@@ -352,7 +352,7 @@ Public Class FormProject
             blnEnabled = (blnCanChangeFormats AndAlso TypeOf objDrCurrent Is AGEDrawableCurvedText)
 
             ' AndAlso keeps the cast from running when the selection is not curved text.
-            .CurvedTextPositionToolStripButton.Checked = (blnEnabled AndAlso CType(objDrCurrent, AGEDrawableCurvedText).TextPosition = AGEDrawableCurvedText.TextLayout.PathDown)
+            .CurvedTextPositionToolStripButton.Checked = (blnEnabled AndAlso CType(objDrCurrent, AGEDrawableCurvedText).TextPosition = AGEDrawableCurvedText.TextLayout.BelowCurve)
 
             .CurvedTextPositionToolStripButton.Enabled = blnEnabled
             .CurvedTextAngleToolStripButton.Enabled = blnEnabled
@@ -422,8 +422,8 @@ Public Class FormProject
             Me.MoveLastToolStripMenuItem.Enabled = blnEnabled
             .MoveLastToolStripButton.Enabled = blnEnabled
 
-            blnEnabled = (blnIsSelected Or enuAge = AGEContext.InteractStates.InsertingText _
-                          Or enuAge = AGEContext.InteractStates.InteractingText)
+            blnEnabled = (blnIsSelected Or enuAge = AGEContext.InteractStates.AddNewResize _
+                          Or enuAge = AGEContext.InteractStates.TextEditing)
 
             .StatusBarPanelDimensionLabel.Text = IIf(blnEnabled, _
                                                 ResourceManager.Translate("OBJ_Size", "Dimensioni"), "")
@@ -482,8 +482,8 @@ Public Class FormProject
         Dim enuAge As AGEContext.InteractStates = Me.ActiveContext.InteractState
         ' Raw cursor position is shown only while idle or placing a barcode with nothing selected.
         ' Otherwise the selection handlers own the panel.
-        If (enuAge = AGEContext.InteractStates.None Or _
-            enuAge = AGEContext.InteractStates.InsertingBarcode) AndAlso _
+        If (enuAge = AGEContext.InteractStates.Selecting Or _
+            enuAge = AGEContext.InteractStates.AddNewStart) AndAlso _
            Me.ActiveContext.SelectedObjects.Count = 0 Then
             With CType(Me.MdiParent, FormMain)
                 ' These values are already in world units, unlike FormatPosition, which converts
@@ -725,11 +725,11 @@ Public Class FormProject
         ' this card's edit box.
         ActiveTextEdit = CType(objContext.EditBox, AGERichTextBox)
         OnActiveContextChanged()
-        ' Only positions above 1 enable delete, so the first two cards (positions 0 and 1) can
-        ' never be removed from the navigator. The designer sets the navigator's DeleteItem to
+        ' Only positions above 0 enable delete, so the first card (the master) can never be
+        ' removed from the navigator. The designer sets the navigator's DeleteItem to
         ' Nothing, so this button is enabled here and its click is handled in code, not by the
         ' navigator.
-        Me.BindingNavigatorDeleteItem.Enabled = (TheBindingsSource.AllowRemove AndAlso TheBindingsSource.Position > 1)
+        Me.BindingNavigatorDeleteItem.Enabled = (TheBindingsSource.AllowRemove AndAlso TheBindingsSource.Position > 0)
     End Sub
 
     Private Sub TheBindingsSource_PositionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TheBindingsSource.PositionChanged
@@ -1097,7 +1097,7 @@ Public Class FormProject
                .SelectedObjects(0).BackColorArgb <> objColor.ToArgb Then
                 .SelectedObjects(0).BackColor = objColor
                 .ObjectModified(.SelectedObjects(0))
-                If (.InteractState = AGEContext.InteractStates.InteractingCurvedText) Then
+                If (.InteractState = AGEContext.InteractStates.TextEditing) Then
                     Dim objColorBackColor As Color
                     objColorBackColor = .SelectedObjects(0).BackColor
                     ' While curved text is edited, the edit box takes the fill colour, with
@@ -1178,6 +1178,17 @@ Public Class FormProject
         Dim tsmn As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         Me.ActiveTextEdit.SelectedText = "[" + tsmn.Text + "]"
         Me.ActiveTextEdit.Focus()
+    End Sub
+
+    Private Sub FormProject_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' The cards of the project set by the document go to the navigator.
+        LoadDBColumns()
+        ' Mono moves the position while the list is set, before Current is valid.
+        RemoveHandler TheBindingsSource.PositionChanged, AddressOf TheBindingsSource_PositionChanged
+        TheBindingsSource.DataSource = Project.Context
+        AddHandler TheBindingsSource.PositionChanged, AddressOf TheBindingsSource_PositionChanged
+        TheBindingNavigator.BindingSource = TheBindingsSource
+        ActivateCurrentContext()
     End Sub
 
     Private Sub FormProject_Shown(sender As Object, e As EventArgs) Handles Me.Shown

@@ -88,8 +88,8 @@ Partial Class ModelSaveAsDialog
         '
         Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
-        Me.ImageList1.Images.SetKeyName(0, "gear_1.bmp")
-        Me.ImageList1.Images.SetKeyName(1, "CD_16.bmp")
+        Me.ImageList1.Images.Add("gear_1.bmp", CType(resources.GetObject("ImageList1.gear_1"), System.Drawing.Image))
+        Me.ImageList1.Images.Add("CD_16.bmp", CType(resources.GetObject("ImageList1.CD_16"), System.Drawing.Image))
         '
         'cmdNuovaCategoria
         '

@@ -85,7 +85,7 @@ Public Class PrintSetupDialog
         updwStartFormat.Value = mvar_intPrintStartFormat
         ' A negative stored end means all formats. The range controls then just get a default to
         ' show.
-        updwEndFormat.Value = IIf(mvar_intPrintEndFormat > 0, mvar_intPrintEndFormat, intNumFormats - 1)
+        updwEndFormat.Value = IIf(mvar_intPrintEndFormat > 0, mvar_intPrintEndFormat, intNumFormats)
 
         If mvar_blnPrintMasterOnly Then
             optMaster.Checked = True

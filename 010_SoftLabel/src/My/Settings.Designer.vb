@@ -416,7 +416,7 @@ Namespace My
         
         Public DistributorHelpFile As String = Nothing
         
-        Public SessionMeasurementUnit As Syrivik.Windows.Forms.AGE.AGEContext.MeasurementUnits = Syrivik.Windows.Forms.AGE.AGEContext.MeasurementUnits.Millimeter
+        Public SessionMeasurementUnit As Syrivik.Windows.Forms.AGE.AGEContext.MeasurementUnits = Syrivik.Windows.Forms.AGE.AGEContext.MeasurementUnits.Millimeters
         
         Public SessionMeasurementUnitSymbol As String = "mm"
     End Class
