@@ -82,13 +82,15 @@ Public Partial Class DordeRa
     End Sub
 
     Private Sub SetRulersSelection(ByVal objRect As RectangleF)
-        ' Ranges are (start, end) in world units; TheContext must be set.
+        ' Ranges are (start, end) in the rulers' pixels; TheContext must be set.
+        Dim objPx As SizeF = TheContext.WorldSize(Syrivik.Windows.Forms.AGE.AGEContext.AssignableMeasurementUnits.Pixel)
+        Dim objHI As SizeF = TheContext.HundredthInchSize
         RulerControlHorizontal.SelectedRange = New PointF( _
-                TheContext.HundredthInchToWorld(objRect.X), _
-                TheContext.HundredthInchToWorld(objRect.X + objRect.Width))
+                objRect.X * objPx.Width / objHI.Width, _
+                (objRect.X + objRect.Width) * objPx.Width / objHI.Width)
         RulerControlVertical.SelectedRange = New PointF( _
-                TheContext.HundredthInchToWorld(objRect.Y), _
-                TheContext.HundredthInchToWorld(objRect.Y + objRect.Height))
+                objRect.Y * objPx.Height / objHI.Height, _
+                (objRect.Y + objRect.Height) * objPx.Height / objHI.Height)
 
     End Sub
 

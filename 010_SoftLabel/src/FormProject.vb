@@ -725,11 +725,11 @@ Public Class FormProject
         ' this card's edit box.
         ActiveTextEdit = CType(objContext.EditBox, AGERichTextBox)
         OnActiveContextChanged()
-        ' Only positions above 0 enable delete, so the first card (the master) can never be
-        ' removed from the navigator. The designer sets the navigator's DeleteItem to
+        ' Only positions above 1 enable delete, so the first two cards (positions 0 and 1) can
+        ' never be removed from the navigator. The designer sets the navigator's DeleteItem to
         ' Nothing, so this button is enabled here and its click is handled in code, not by the
         ' navigator.
-        Me.BindingNavigatorDeleteItem.Enabled = (TheBindingsSource.AllowRemove AndAlso TheBindingsSource.Position > 0)
+        Me.BindingNavigatorDeleteItem.Enabled = (TheBindingsSource.AllowRemove AndAlso TheBindingsSource.Position > 1)
     End Sub
 
     Private Sub TheBindingsSource_PositionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TheBindingsSource.PositionChanged

@@ -261,7 +261,7 @@ Public Class CommandTests
     End Sub
 
     <Fact>
-    Public Sub Cards_AddedAndSwitched_KeepTheZoom_AndTheFirstAddedCanBeDeleted()
+    Public Sub Cards_AddedAndSwitched_KeepTheZoom_AndOnlyCardsAfterTheSecondCanBeDeleted()
         Dim frmMain As FormMain = MainWithProject()
         Try
             Dim frmView As FormProject = CType(frmMain.ActiveMdiChild, FormProject)
@@ -269,6 +269,8 @@ Public Class CommandTests
             frmView.BindingNavigatorAddNewItem.PerformClick()
             Assert.Equal(2, frmView.Project.Context.Count)
             Assert.Same(frmView.Project.Context(1), frmView.ActiveContext)
+            Assert.False(frmView.BindingNavigatorDeleteItem.Enabled, "the first two cards stay")
+            frmView.BindingNavigatorAddNewItem.PerformClick()
             Assert.True(frmView.BindingNavigatorDeleteItem.Enabled)
             frmView.Zoom("200")
             frmView.BindingNavigatorMoveFirstItem.PerformClick()
