@@ -33,6 +33,8 @@ Public Class PrintPreviewDialog
         ' without a Tag match no case and do nothing here.
         Select Case e.ClickedItem.Tag
             Case "Print"
+                ' Mono's preview leaves its own controller on the document: printing needs the plain one.
+                Document.PrintController = New System.Drawing.Printing.StandardPrintController
                 Document.Print()
                 ' Setting DialogResult closes a modally shown form. Cancel is returned after
                 ' printing, and Retry when the page setup is accepted or the print dialog is
@@ -42,6 +44,7 @@ Public Class PrintPreviewDialog
                 Dim intRV As System.Windows.Forms.DialogResult
                 intRV = ThePrintDialog.ShowDialog(Me)
                 If intRV = DialogResult.OK Then
+                    Document.PrintController = New System.Drawing.Printing.StandardPrintController
                     Document.Print()
                     Me.DialogResult = DialogResult.Cancel
                 Else

@@ -794,9 +794,15 @@ Public Class FormProject
         Static blnLastCommand As Boolean = False
 
         ActiveContext.InteractState = 0
+        ' Mono's preview draws again while the setup dialog is open: that job is dropped.
+        Static blnInSetup As Boolean = False
+        If blnInSetup Then Return False
 
         If blnLastCommand = False AndAlso Project.PrintDefaults = True Then
-            Select Case My.Forms.PrintSetupDialog.Manage(Project)
+            blnInSetup = True
+            Dim enuResult As DialogResult = My.Forms.PrintSetupDialog.Manage(Project)
+            blnInSetup = False
+            Select Case enuResult
                 Case DialogResult.Cancel
                     Return False
                 Case DialogResult.Yes
