@@ -137,6 +137,8 @@ Public Partial Class DordeRa
             If RulerControlVertical.Height <> sngAux Then RulerControlVertical.Height = sngAux
             sngAux = TheContext.WorldSize(Syrivik.Windows.Forms.AGE.AGEContext.AssignableMeasurementUnits.Pixel).Height
             If RulerControlVertical.EndValue <> sngAux Then RulerControlVertical.EndValue = sngAux
+            ' A zoom changes the pixels, so the selected ranges are set again.
+            TheContext_SelectionChanged()
             SetPanelsVisible()
 
         Catch ex As Exception

@@ -2285,6 +2285,21 @@ BreakLabel:
     Return GetMaskPath(AllObjects)
   End Function
 
+  ''' <summary>
+  ''' The mask path as a clip region, each figure XORed in: the path's alternate fill, so a mask
+  ''' inside the border cuts a hole. Mono's New Region(GraphicsPath) fills every figure.
+  ''' </summary>
+  Friend Shared Function GetMaskRegion(ByVal objPath As System.Drawing.Drawing2D.GraphicsPath) As Region
+    Dim objIt As New System.Drawing.Drawing2D.GraphicsPathIterator(objPath)
+    Dim objFigure As New System.Drawing.Drawing2D.GraphicsPath, blnClosed As Boolean
+    If objIt.SubpathCount <= 1 Then Return New Region(objPath)
+    GetMaskRegion = New Region
+    GetMaskRegion.MakeEmpty()
+    Do While objIt.NextSubpath(objFigure, blnClosed) > 0
+      GetMaskRegion.Xor(objFigure)
+    Loop
+  End Function
+
   Private Sub PicCanvas_Invalidated(ByVal sender As Object, ByVal e As System.Windows.Forms.InvalidateEventArgs) Handles PicCanvas.Invalidated
     Select Case InteractState
       Case InteractStates.Selecting
@@ -2315,7 +2330,7 @@ BreakLabel:
         ' cleared to the background, so only the mask outside shows the mask colour.
         objRgn = e.Graphics.Clip
         e.Graphics.Clear(Me.MaskObjectsColor)
-        e.Graphics.Clip = New Region(objPath)
+        e.Graphics.Clip = GetMaskRegion(objPath)
       End If
       e.Graphics.Clear(mvar_clrBackColor)
       If mvar_enuInteractState = InteractStates.TextEditing Then
@@ -2449,7 +2464,7 @@ BreakLabel:
     If objPath Is Nothing Then
       gr.Clip = New Region(New RectangleF(0, 0, mvar_objHISize.Width, mvar_objHISize.Height))
     Else
-      gr.Clip = New Region(objPath)
+      gr.Clip = GetMaskRegion(objPath)
     End If
 
     gr.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias

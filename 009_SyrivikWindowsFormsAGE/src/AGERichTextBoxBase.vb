@@ -167,6 +167,32 @@ Public Class AGERichTextBoxBase
     End Property
 
     ''' <summary>
+    ''' Mono fails to read or set the alignment while the selection starts on a wrapped line, so
+    ''' the selection starts at its paragraph meanwhile.
+    ''' </summary>
+    Public Shadows Property SelectionAlignment() As HorizontalAlignment
+        Get
+            Dim enuAlign As HorizontalAlignment
+            AtParagraphStart(Sub() enuAlign = MyBase.SelectionAlignment)
+            Return enuAlign
+        End Get
+        Set(ByVal Value As HorizontalAlignment)
+            AtParagraphStart(Sub() MyBase.SelectionAlignment = Value)
+        End Set
+    End Property
+
+    Private Sub AtParagraphStart(ByVal fnDo As Action)
+        Dim intOldStart As Integer = SelectionStart, intOldLength As Integer = SelectionLength
+        Dim intStart As Integer = Text.Substring(0, intOldStart).LastIndexOf(ChrW(10)) + 1
+        Dim blnRedrawOff As Boolean = mvar_blnRedrawOff, blnHalt As Boolean = mvar_blnHaltRecursion
+        mvar_blnRedrawOff = True : mvar_blnHaltRecursion = True
+        Me.Select(intStart, intOldStart + intOldLength - intStart)
+        fnDo()
+        Me.Select(intOldStart, intOldLength)
+        mvar_blnRedrawOff = blnRedrawOff : mvar_blnHaltRecursion = blnHalt
+    End Sub
+
+    ''' <summary>
     ''' Calls fnWord for each control word outside the header groups, with its name, its
     ''' parameter (or Nothing) and its text; the returned text replaces it.
     ''' </summary>

@@ -482,7 +482,7 @@ End Class
                 Dim objPath As Drawing2D.GraphicsPath = GetMaskPath()
                 If Not objPath Is Nothing Then
                     ' The mask path replaces the size clip rather than narrowing it.
-                    gr.Clip = New Region(objPath)
+                    gr.Clip = AGEContext.GetMaskRegion(objPath)
                 End If
             End If
 

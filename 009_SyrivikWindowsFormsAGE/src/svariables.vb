@@ -574,6 +574,12 @@ End Class
         ' Restore the graphics state.
         gr.Restore(grState)
     End Sub
+
+    ' Draws with the rounding radius; MyClass keeps the text's ghost fill out of it.
+    Public Overrides Sub Draw(ByVal gr As Graphics, ByVal blnPrintableOnly As Boolean, Optional ByVal blnUseMask As Boolean = True)
+        If blnPrintableOnly AndAlso Not Printable Then Exit Sub
+        MyClass.DrawAsRectangle(gr)
+    End Sub
 #End Region
 
 #Region " DrawMovedOutline "

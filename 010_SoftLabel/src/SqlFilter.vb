@@ -38,7 +38,7 @@ Public Class SqlFilter
             If r.Op = SqlFilterRow.SqlFilterOperator.NotNull Then Continue For
 
             Dim typColumn As Type = GetType(String)
-            If collDataColumns IsNot Nothing AndAlso collDataColumns.Contains(r.ColumnName) Then typColumn = collDataColumns(r.ColumnName).DataType
+            If collDataColumns IsNot Nothing AndAlso r.ColumnName IsNot Nothing AndAlso collDataColumns.Contains(r.ColumnName) Then typColumn = collDataColumns(r.ColumnName).DataType
             Dim strOperand As String = IIf(r.Operand Is Nothing, "", r.Operand)
             Dim objValue As Object = strOperand
             If typColumn IsNot GetType(String) Then

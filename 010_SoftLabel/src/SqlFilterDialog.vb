@@ -214,7 +214,8 @@ Public Class SqlFilterDialog
     End Sub
 
     Private Sub TheGrid_UserAddedRow(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles TheGrid.UserAddedRow
-        If e.Row.Index > 0 Then e.Row.Cells("Concat").Value = New SqlFilterRow.SqlFilterConcatenationValue(SqlFilterRow.SqlFilterConcatenation.SqlAnd).ToString()
+        ' Under Mono e.Row is the row being edited, and the first one loses the read-only joiner set in Manage.
+        If e.Row.Index > 0 Then e.Row.Cells("Concat").Value = New SqlFilterRow.SqlFilterConcatenationValue(SqlFilterRow.SqlFilterConcatenation.SqlAnd).ToString() Else e.Row.Cells("Concat").ReadOnly = True
     End Sub
 
     Private Sub MoveUpToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveUpToolStripButton.Click

@@ -183,6 +183,25 @@ Public Class AGETests
     End Sub
 
     <Fact>
+    Public Sub AlignmentWorksWithTheCaretOnAWrappedLine()
+        Dim objForm As Form = Nothing
+        Dim objContext As AGEContext = NewEditor(objForm)
+        Try
+            Dim objText As New ProbeText With {.RtfText = "{\rtf1\ansi{\fonttbl{\f0 Arial;}}\pard\f0\fs28 one two three four five six seven eight}"}
+            objText.Bounds = New RectangleF(10, 10, 60, 80)
+            objContext.AddNew(objText, True)
+            Dim objEdit As AGERichTextBox = CType(objContext.EditBox, AGERichTextBox)
+            objEdit.Select(objEdit.TextLength, 0)
+            Assert.True(objEdit.GetLineFromCharIndex(objEdit.TextLength) > 0)
+            objEdit.SelectionAlignment = HorizontalAlignment.Center
+            Assert.Equal(HorizontalAlignment.Center, objEdit.SelectionAlignment)
+            Assert.Equal(objEdit.TextLength, objEdit.SelectionStart)
+        Finally
+            objForm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EditorInMillimetresShowsObjectsAndRulersAndDrawsARectangleWithTheMouse()
         Dim objForm As Form = Nothing
         Dim objContext As AGEContext = NewEditor(objForm)
@@ -211,6 +230,25 @@ Public Class AGETests
             Assert.Equal(60.0!, objNew.Width, 1)
             Assert.Equal(50.0!, objNew.Height, 1)
             Assert.True(objContext.IsObjectSelected(objNew))
+        Finally
+            objForm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MaskInsideTheBorderCutsAHole()
+        Dim objForm As Form = Nothing
+        Dim objContext As AGEContext = NewEditor(objForm)
+        Try
+            objContext.AddBorderObject(New AGEDrawableRectangle)
+            Add(objContext, New AGEDrawableRectangle With {.BackColor = Color.Blue}, 10, 10)
+            Add(objContext, New AGEDrawableRectangle With {.IsMask = True}, 100, 40)
+            Using bmp As New Bitmap(400, 200), gr As Graphics = Graphics.FromImage(bmp)
+                gr.Clear(Color.Gray)
+                objContext.Draw(gr, False)
+                Assert.Equal(Color.Blue.ToArgb, bmp.GetPixel(50, 50).ToArgb)
+                Assert.Equal(Color.Gray.ToArgb, bmp.GetPixel(120, 60).ToArgb)
+            End Using
         Finally
             objForm.Dispose()
         End Try

@@ -163,6 +163,17 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub ComposingWithAHalfFilledRowStillGivesTheText()
+        ' The filter dialog composes while a new row has no column yet.
+        Dim objTable As New DataTable
+        objTable.Columns.Add("price", GetType(Decimal))
+        Dim objFilter As New SqlFilter
+        objFilter.Rows.Add(New SqlFilterRow(SqlFilterRow.SqlFilterConcatenation.SqlNoOp, "price", SqlFilterRow.SqlFilterOperator.GT, "1"))
+        objFilter.Rows.Add(New SqlFilterRow(SqlFilterRow.SqlFilterConcatenation.SqlAnd, Nothing, SqlFilterRow.SqlFilterOperator.SqlNoOp, Nothing))
+        Assert.StartsWith("price > 1 AND ", objFilter.ComposeSql(objTable.Columns))
+    End Sub
+
+    <Fact>
     Public Sub CreatedCDKeysAreWrittenAndDecodeBack()
         Dim objProject As ProjectContext = LinkedProject("cdkeys", "")
         Dim bytMajor As Byte = 3, bytMinor As Byte = 4
