@@ -1194,7 +1194,8 @@ Public Class FormProject
         TheBindingsSource.DataSource = Project.Context
         AddHandler TheBindingsSource.PositionChanged, AddressOf TheBindingsSource_PositionChanged
         TheBindingNavigator.BindingSource = TheBindingsSource
-        ActivateCurrentContext()
+        ' Every card lays its texts out again, now with the project's fields.
+        DBChanged()
     End Sub
 
     Private Sub FormProject_Shown(sender As Object, e As EventArgs) Handles Me.Shown

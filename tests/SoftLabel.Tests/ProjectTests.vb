@@ -84,6 +84,36 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub OpenedProject_ShowsTheSerialNumberInItsTexts()
+        Dim objProject As New ProjectContext
+        objProject.Resize(New TorviTix, New SizeF(827, 1169), New PointF(0, 0), GetType(AGEDrawableRectangle), New SizeF(400, 300), 0, 1, 1, 0, 0, _
+                          AGEContext.MeasurementUnits.Millimeters, "Master", 1, False)
+        Dim objText As New AGEDrawableText With {.Bounds = New RectangleF(10, 10, 200, 50)}
+        Using rtb As New AGERichTextBox()
+            rtb.Text = "SN:" & ProjectContext.SerialNumberField
+            objText.RtfText = rtb.Rtf
+        End Using
+        objProject.Context(0).AddNew(objText)
+        objProject.SerialNumberInitialValue = 7
+        Dim strFile As String = Path.Combine(Path.GetTempPath, "SerialNumber_" & Guid.NewGuid.ToString("N") & ".prj")
+        File.WriteAllText(strFile, objProject.SaveToXmlString)
+
+        Global.SoftLabel.My.MySettings.Default.AutoNewProject = False
+        Dim frmMain As New FormMain
+        Try
+            frmMain.Show()
+            frmMain.OpenDocument(strFile)
+            Application.DoEvents()
+            Dim frmView As FormProject = CType(frmMain.ActiveMdiChild, FormProject)
+            Dim objLoaded As AGEDrawableText = frmView.Project.Context(0).AllObjects(1)
+            Dim colLines As List(Of AGETextLine) = GetType(AGEDrawableText).GetField("mvar_objTextLines", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(objLoaded)
+            Assert.Equal("SN:7", String.Concat(colLines(0).Pieces.Select(Function(p) p.DisplayText)))
+        Finally
+            frmMain.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ModelsFile_ReadsBack_AndAChangedByteIsNotTakenForTheOriginal()
         Dim strDirectory As String = Path.Combine(Path.GetTempPath, "ProjectTestsModels")
         Directory.CreateDirectory(strDirectory)
