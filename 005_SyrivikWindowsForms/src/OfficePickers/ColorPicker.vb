@@ -138,6 +138,19 @@ Namespace OfficePickers.ColorPicker
             Invalidate()
         End Sub
 
+        ''' <summary>
+        ''' A drop-down holding this grid, as both pickers show it.
+        ''' </summary>
+        Friend Function NewDropDown() As ToolStripDropDown
+            Dim objHost As New ToolStripControlHost(Me)
+            objHost.AutoSize = False
+            objHost.Size = Size
+            objHost.Margin = Padding.Empty
+            NewDropDown = New ToolStripDropDown
+            NewDropDown.Padding = Padding.Empty
+            NewDropDown.Items.Add(objHost)
+        End Function
+
         Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
             MyBase.OnMouseUp(e)
             If e.Button <> MouseButtons.Left Then Exit Sub
@@ -179,14 +192,7 @@ Namespace OfficePickers.ColorPicker
         Public Event SelectedColorChanged As EventHandler
 
         Public Sub New()
-            Dim objHost As New ToolStripControlHost(mvar_objGrid)
-            objHost.AutoSize = False
-            objHost.Size = mvar_objGrid.Size
-            objHost.Margin = Padding.Empty
-            Dim objDropDown As New ToolStripDropDown
-            objDropDown.Padding = Padding.Empty
-            objDropDown.Items.Add(objHost)
-            DropDown = objDropDown
+            DropDown = mvar_objGrid.NewDropDown()
         End Sub
 
         ''' <summary>
@@ -245,7 +251,7 @@ Namespace OfficePickers.ColorPicker
         Inherits ComboBox
 
         Private WithEvents mvar_objGrid As New ColorGrid
-        Private ReadOnly mvar_objDropDown As New ToolStripDropDown
+        Private ReadOnly mvar_objDropDown As ToolStripDropDown = mvar_objGrid.NewDropDown()
         Private mvar_objColor As Color = Color.Black
 
         Public Event SelectedColorChanged As EventHandler
@@ -253,12 +259,6 @@ Namespace OfficePickers.ColorPicker
         Public Sub New()
             DrawMode = DrawMode.OwnerDrawFixed
             DropDownStyle = ComboBoxStyle.DropDownList
-            Dim objHost As New ToolStripControlHost(mvar_objGrid)
-            objHost.AutoSize = False
-            objHost.Size = mvar_objGrid.Size
-            objHost.Margin = Padding.Empty
-            mvar_objDropDown.Padding = Padding.Empty
-            mvar_objDropDown.Items.Add(objHost)
         End Sub
 
         ''' <summary>
