@@ -12,6 +12,8 @@ PRINTER=PDF
 # cups-pdf writes into the printing user's home; root too.
 if [ -f /etc/cups/cups-pdf.conf ]; then
     sed -i 's|^#\?Out .*|Out ${HOME}/PDF|; s|^#\?AnonDirName .*|AnonDirName /var/spool/cups-pdf/ANONYMOUS|' /etc/cups/cups-pdf.conf
+    # The page as printed: Ghostscript would turn a page whose texts run mostly upright.
+    sed -i 's|^#\?\(GSCall .*\)AutoRotatePages=/PageByPage|\1AutoRotatePages=/None|' /etc/cups/cups-pdf.conf
 fi
 mkdir -p /var/spool/cups-pdf/ANONYMOUS
 chmod 1777 /var/spool/cups-pdf/ANONYMOUS

@@ -204,6 +204,9 @@ Partial Public Class FormMain
             blnDrawPrintable = Not My.Settings.PreviewNotPrintableObjects
         Else
             blnDrawPrintable = True
+            ' In points scaled to hundredths of an inch: Mono's printer clips and draws at one scale.
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.ScaleTransform(0.72F, 0.72F)
             ' On a real printer the graphics origin sits at the printable area's corner. Shifting
             ' back by its offset puts drawing coordinates at the paper edge, as in preview.
             e.Graphics.TranslateTransform(-e.PageSettings.PrintableArea.X, -e.PageSettings.PrintableArea.Y)

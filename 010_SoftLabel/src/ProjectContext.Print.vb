@@ -315,6 +315,8 @@ Partial Public Class ProjectContext
         With mvar_objDrawPSI
             If .AutoCenter Then
                 Dim objBounds As RectangleF = gr.VisibleClipBounds
+                ' Mono's printer Graphics has no visible bounds: the sheet is centred on its own size.
+                If objBounds.IsEmpty Then objBounds.Size = Page.HundredthInchSize
                 gr.TranslateTransform(objBounds.X + (objBounds.Width - Page.HundredthInchSize.Width * .XScale) / 2, _
                                       objBounds.Y + (objBounds.Height - Page.HundredthInchSize.Height * .YScale) / 2)
             End If

@@ -80,8 +80,6 @@ Public Class SqlFilterDialog
             TheGrid.Item("Concat", mx).Value = New SqlFilterRow.SqlFilterConcatenationValue(SqlFilterRow.SqlFilterConcatenation.SqlAnd).ToString()
         End If
 
-        mvar_blnHaltRecursion = False
-
         If Me.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return False
 
         Read(mvar_objFilter)
@@ -91,6 +89,12 @@ Public Class SqlFilterDialog
 
         Return True
     End Function
+
+    Private Sub SqlFilterDialog_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' Under Mono, showing the grid removes and adds its new-row line again: the text stays
+        ' as it came until then.
+        mvar_blnHaltRecursion = False
+    End Sub
 
     Private Sub Read(ByVal objF As SqlFilter)
         ' Example: 3 conditions give RowCount 4 and mx 3, so rows 0 to 2 are read.

@@ -118,11 +118,16 @@ Public Class SqlOrderDialog
             End If
             TheGrid("Op", intIndex).Value = New SqlOrderDirectionValue(SqlOrderDirectionValue.FromSql(strTempOp)).ToString()
         Next
-        mvar_blnHaltRecursion = False
         If Me.ShowDialog() <> DialogResult.OK Then Return False
         strOrderBy = Me.Read()
         Return True
     End Function
+
+    Private Sub SqlOrderDialog_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' Under Mono, showing the grid removes and adds its new-row line again: the text stays
+        ' as it came until then.
+        mvar_blnHaltRecursion = False
+    End Sub
 
     Private Function Read() As String
         Dim strOrderBy As String = ""

@@ -174,6 +174,37 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub FilterAndOrderDialogs_ReopenedAndClosedWithOK_KeepTheirTexts()
+        Dim objTable As New DataTable
+        objTable.Columns.Add("price", GetType(Decimal))
+        objTable.Columns.Add("name", GetType(String))
+        Dim objFilter As New SqlFilter
+        objFilter.Rows.Add(New SqlFilterRow(SqlFilterRow.SqlFilterConcatenation.SqlNoOp, "price", SqlFilterRow.SqlFilterOperator.GT, "2"))
+        objFilter.Rows.Add(New SqlFilterRow(SqlFilterRow.SqlFilterConcatenation.SqlAnd, "name", SqlFilterRow.SqlFilterOperator.NotEq, "D'Arcy Lemons"))
+        objFilter.SqlUsed = objFilter.ComposeSql(objTable.Columns)
+        Dim strSql As String = objFilter.SqlUsed
+
+        Using objDialog As New SqlFilterDialog
+            AddHandler objDialog.Shown, Sub() objDialog.OK_Button.PerformClick()
+            Assert.True(objDialog.Manage(objFilter, objTable.Columns))
+        End Using
+        Assert.Equal(strSql, objFilter.SqlUsed)
+        Assert.Equal(2, objFilter.Rows.Count)
+
+        Dim strOrder As String = "name DESC, price"
+        Dim strShown As String = Nothing
+        Using objDialog As New SqlOrderDialog
+            AddHandler objDialog.Shown, Sub()
+                                            strShown = objDialog.txtSql.Text
+                                            objDialog.OK_Button.PerformClick()
+                                        End Sub
+            Assert.True(objDialog.Manage(strOrder, objTable.Columns))
+        End Using
+        Assert.Equal("name DESC, price", strShown)
+        Assert.Equal("name DESC, price", strOrder)
+    End Sub
+
+    <Fact>
     Public Sub CreatedCDKeysAreWrittenAndDecodeBack()
         Dim objProject As ProjectContext = LinkedProject("cdkeys", "")
         Dim bytMajor As Byte = 3, bytMinor As Byte = 4

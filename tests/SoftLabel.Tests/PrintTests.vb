@@ -6,7 +6,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Printing a .prj opened in the program's main window, as File > Print does without its dialog
-''' ("-print"), onto the installed printer (.ci/setup-printer.sh) with the pages kept as images.
+''' ("-print"), onto the installed printer (.ci/setup-printer.sh) with the pages kept as images,
+''' or onto its PDF printer, whose words are read back with pdftotext.
 ''' The sheet is A4 with 2 x 3 labels of 300 x 200 hundredths of an inch from (100, 100), 50 apart;
 ''' the master card holds a black square at (10, 10)-(50, 50) and a text with a field.
 ''' </summary>
@@ -60,9 +61,10 @@ Public Class PrintTests
     End Function
 
     ''' <summary>
-    ''' Opens strFile in the main window and prints it directly, the pages going to images.
+    ''' Opens strFile in the main window and prints it directly, the pages going to images, or
+    ''' with blnToPdf to the printer "PDF".
     ''' </summary>
-    Private Shared Function PrintProject(ByVal strFile As String) As PrintResult
+    Private Shared Function PrintProject(ByVal strFile As String, Optional ByVal blnToPdf As Boolean = False) As PrintResult
         Dim objResult As New PrintResult
         Global.SoftLabel.My.MySettings.Default.AutoNewProject = False
         Using frm As New FormMain
@@ -76,7 +78,7 @@ Public Class PrintTests
                 AddHandler objCard.TextPieceNeeded, Sub(objPiece As AGETextPiece) objResult.Fields.Add(objPiece.DisplayText)
             Next
             Dim objController As New PreviewPrintController
-            frm.ThePrintDocument.PrintController = objController
+            If blnToPdf Then frm.ThePrintDialog.PrinterSettings.PrinterName = "PDF" Else frm.ThePrintDocument.PrintController = objController
             frm.Print(False, True)
             objResult.PageSize = objView.Project.Page.HundredthInchSize
             For Each objPage As PreviewPageInfo In objController.GetPreviewPageInfo
@@ -140,24 +142,89 @@ Public Class PrintTests
         Assert.Equal(0, objResult.Project.DBLinkCurrentRecord)
     End Sub
 
-    <Fact>
-    Public Sub PrinterScalingSavedForThePrinter_MovesAndStretchesTheSheet()
+    ''' <summary>
+    ''' Runs objPrint with objItem as the only printer scaling saved in the settings.
+    ''' </summary>
+    Private Shared Sub WithPrinterScaling(ByVal objItem As PrinterScalingItem, ByVal objPrint As Action)
         Dim objSettings As Global.SoftLabel.My.MySettings = Global.SoftLabel.My.MySettings.Default
         Dim strOld As String = objSettings.PrinterScaling
         Dim objScaling As New PrinterScaling
-        Dim objItem As New PrinterScalingItem With {.PrinterName = New PrinterSettings().PrinterName, .XOffset = 40, .YOffset = 30, .XScale = 1.2, .YScale = 1.1}
         objScaling.Printers.Add(objItem)
         objSettings.PrinterScaling = objScaling.SaveToXmlString
         Try
-            Dim objResult As PrintResult = PrintProject(MakeProject("", Sub(p) p.PrintNumSeries = 6))
-            For Each objPosition As Point In arrPositions
-                Dim objMoved As New Point(CInt(40 + objPosition.X * 1.2), CInt(30 + objPosition.Y * 1.1))
-                Assert.True(objResult.HasSquare(0, objMoved), "label moved to " & objMoved.ToString)
-                Assert.False(objResult.HasSquare(0, objPosition), "nothing left at " & objPosition.ToString)
-            Next
+            objPrint()
         Finally
             objSettings.PrinterScaling = strOld
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrinterScalingSavedForThePrinter_MovesAndStretchesTheSheet()
+        Dim objResult As PrintResult = Nothing
+        WithPrinterScaling(New PrinterScalingItem With {.PrinterName = New PrinterSettings().PrinterName, .XOffset = 40, .YOffset = 30, .XScale = 1.2, .YScale = 1.1}, _
+                           Sub() objResult = PrintProject(MakeProject("", Sub(p) p.PrintNumSeries = 6)))
+        For Each objPosition As Point In arrPositions
+            Dim objMoved As New Point(CInt(40 + objPosition.X * 1.2), CInt(30 + objPosition.Y * 1.1))
+            Assert.True(objResult.HasSquare(0, objMoved), "label moved to " & objMoved.ToString)
+            Assert.False(objResult.HasSquare(0, objPosition), "nothing left at " & objPosition.ToString)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The words of the PDF that the printer "PDF" (cups-pdf, in ~/PDF) makes of strFile printed
+    ''' directly, each with its top-left corner in hundredths of an inch from the paper's corner.
+    ''' </summary>
+    Private Shared Function PrintToPdf(ByVal strFile As String) As List(Of KeyValuePair(Of String, PointF))
+        Dim strOutput As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF")
+        Directory.CreateDirectory(strOutput)
+        Dim datStart As Date = Date.Now.AddSeconds(-1)
+        PrintProject(strFile, True)
+        Dim strPdf As String = Nothing
+        For intI As Integer = 1 To 60
+            strPdf = Directory.GetFiles(strOutput, "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= datStart).FirstOrDefault
+            If strPdf IsNot Nothing AndAlso Process.Start(New ProcessStartInfo("lpstat", "-o PDF") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd = "" Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.NotNull(strPdf)
+        Dim objInfo As New ProcessStartInfo("pdftotext", "-bbox """ & strPdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim objWords As New List(Of KeyValuePair(Of String, PointF))
+        For Each objMatch As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(Process.Start(objInfo).StandardOutput.ReadToEnd, _
+            "xMin=""([\d.]+)"" yMin=""([\d.]+)""[^>]*>([^<]*)</word>")
+            objWords.Add(New KeyValuePair(Of String, PointF)(objMatch.Groups(3).Value, _
+                New PointF(CSng(Val(objMatch.Groups(1).Value)) / 0.72F, CSng(Val(objMatch.Groups(2).Value)) / 0.72F)))
+        Next
+        File.Delete(strPdf)
+        Return objWords
+    End Function
+
+    <Fact>
+    Public Sub ThreeTextsOfACard_PrintedToThePdfPrinter_StandOnEveryLabel_CentredMovedAndScaled()
+        Dim objWords As List(Of KeyValuePair(Of String, PointF)) = Nothing
+        Dim strFile As String = MakeProject("ALFA", _
+            Sub(p)
+                p.PrintNumSeries = 6
+                For Each strWord As String In New String() {"BETA", "GAMMA"}
+                    Dim objText As New AGEDrawableText With {.Bounds = New RectangleF(60, If(strWord = "BETA", 80, 140), 200, 50)}
+                    Using rtb As New RichTextBox()
+                        rtb.Text = strWord
+                        objText.RtfText = rtb.Rtf
+                    End Using
+                    p.Context(0).AddNew(objText)
+                Next
+            End Sub)
+        WithPrinterScaling(New PrinterScalingItem With {.PrinterName = "PDF", .XOffset = 20, .YOffset = 10, .XScale = 0.9, .YScale = 0.8, .AutoCenter = True}, _
+                           Sub() objWords = PrintToPdf(strFile))
+        ' The A4 sheet (827 x 1169) scaled, centred on the paper and moved by the offset.
+        Dim objMatrix As New Drawing2D.Matrix(0.9F, 0, 0, 0.8F, 827 * 0.05F + 20, 1169 * 0.1F + 10)
+        For Each objWord As KeyValuePair(Of String, Single) In New Dictionary(Of String, Single) From {{"ALFA", 10}, {"BETA", 80}, {"GAMMA", 140}}
+            For Each objPosition As Point In arrPositions
+                ' The top of each word within the top 40 of its own text's rectangle.
+                Dim objCorners() As PointF = {New PointF(objPosition.X + 60, objPosition.Y + objWord.Value), New PointF(objPosition.X + 260, objPosition.Y + objWord.Value + 40)}
+                objMatrix.TransformPoints(objCorners)
+                Dim objTop As RectangleF = RectangleF.FromLTRB(objCorners(0).X, objCorners(0).Y, objCorners(1).X, objCorners(1).Y)
+                Assert.True(objWords.Exists(Function(w) w.Key = objWord.Key AndAlso objTop.Contains(w.Value)), objWord.Key & " on the label at " & objPosition.ToString)
+            Next
+        Next
     End Sub
 
     <Fact>

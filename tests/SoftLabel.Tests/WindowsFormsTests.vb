@@ -57,6 +57,14 @@ Public Class WindowsFormsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ProgramStringResourcesHoldTheMessagesThatCallersLeaveToThem()
+        ' The keys that the program translates with no text of its own ("???").
+        For Each strKey As String In {"SqlFilter_MissingData", "SqlFilter_ConfirmReplace", "PRN_BadPage", "Model_CannotDeleteModel"}
+            Assert.False(String.IsNullOrEmpty(Global.SoftLabel.My.Resources.ApplicationStringResources.ResourceManager.GetString(strKey)), strKey)
+        Next
+    End Sub
+
     Private Shared Sub ClickAt(ByVal objControl As Control, ByVal intX As Integer, ByVal intY As Integer)
         GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objControl, New Object() {New MouseEventArgs(MouseButtons.Left, 1, intX, intY, 0)})
     End Sub
