@@ -16,6 +16,7 @@ namespace Syrivik.Drawing.Drawing2D{
 		protected internal bool m_bFlipY;
 		protected internal Font m_hFont;
 		protected internal Glyph_Map m_Cache;
+		private TextPosition m_CacheTPos;
 		
 		/// <summary>
 		/// Constructs a new instance of the <see cref="Syrivik.Drawing.Drawing2D.GraphicsText"/> class.
@@ -49,6 +50,7 @@ namespace Syrivik.Drawing.Drawing2D{
 		internal void SetFont(Font logFont, bool bFlipY)
 		{
 			m_bFlipY = bFlipY;			
+			m_Cache=new Glyph_Map();
 			//mm font that is to be used
 			m_hFont = logFont;
 		}
@@ -68,8 +70,8 @@ namespace Syrivik.Drawing.Drawing2D{
 			//mm sets FillMode.Winding
 			path.FillMode=FillMode.Winding;
 
-			// GetCellAscent returns font design units, not units scaled to the font size.
-			int ly=m_hFont.FontFamily.GetCellAscent(m_hFont.Style);
+			// GetCellAscent returns font design units, so it is scaled to path units as in Glyph.
+			float ly=m_hFont.FontFamily.GetCellAscent(m_hFont.Style) * (m_hFont.SizeInPoints * 100 / 72.0f / m_hFont.FontFamily.GetEmHeight(m_hFont.Style));
 			// With flipped Y the origin moves down by the ascent, otherwise it moves up.
 			if(m_bFlipY == true)
 			{
@@ -83,10 +85,10 @@ namespace Syrivik.Drawing.Drawing2D{
 			//mm no caching in screen: char last - there is only one character contained
 			char last=str[0];
 
-			//mm as said only the first character is used here
+			//mm each character of the string is added in turn
 			for (int i=0;i<str.Length;i++)
 			{
-				this.AddGlyph(last,ref pntOrigin, ref path, TPos,0f);
+				this.AddGlyph(str[i],ref pntOrigin, ref path, TPos,0f);
 				iStatus = i;
 			}
 		
@@ -108,8 +110,13 @@ namespace Syrivik.Drawing.Drawing2D{
 			bool contains;//mm is a Boolean value if c is in array m_Cache both Keys and value pairs
 			
 			// The cache is keyed by the character alone. The font, flip flag, TPos and baseline
-			// are baked in when a glyph is first built, and SetFont does not clear the cache, so
-			// later calls reuse that first glyph.
+			// are baked in when a glyph is first built, so SetFont and a change of TPos start a
+			// new cache.
+			if(TPos != m_CacheTPos)
+			{
+				m_Cache=new Glyph_Map();
+				m_CacheTPos=TPos;
+			}
 			contains=m_Cache.ContainsKey(c);
 
 			if(contains == false)
