@@ -61,7 +61,7 @@ Public Class PrintPreviewDialog
         ' The loop variable is typed, so the drop-down must contain only menu items, or the cast
         ' fails.
         For Each tsi As ToolStripMenuItem In PagesToolStripSplitButton.DropDownItems
-            tsi.Checked = CBool(tsi Is sender)
+            tsi.Checked = (tsi Is sender)
         Next
         ThePrintPreviewControl.Rows = intRows
         ThePrintPreviewControl.Columns = intCols
