@@ -127,11 +127,9 @@ Public Class PrintPreviewDialog
         For Each tsi As ToolStripMenuItem In ZoomToolStripSplitButton.DropDownItems
             tsi.Checked = (tsi Is sender)
         Next
-        Dim tsiThis As ToolStripMenuItem
-        tsiThis = CType(sender, ToolStripMenuItem)
         Dim dblZoom As Double
         ' An item whose text has no leading number yields 0, which SetZoom treats as automatic.
-        dblZoom = Val(Replace(tsiThis.Text, "%", "")) / 100
+        dblZoom = Val(Replace(CType(sender, ToolStripMenuItem).Text, "%", "")) / 100
         SetZoom(dblZoom)
     End Sub
 
