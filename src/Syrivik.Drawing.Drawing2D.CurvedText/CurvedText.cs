@@ -323,11 +323,11 @@ namespace Syrivik.Drawing.Drawing2D
             {
                 Calc = Inline.DifferanceInPoints(PathPoint, GuidePathPoints[index]);
                 float Pw2 = Calc.X * Calc.X + Calc.Y * Calc.Y;
-                float DX = (float)Math.Sqrt(Pw2);
-                float DY = (float)Math.Sqrt(pw1);
+                float distToStart = (float)Math.Sqrt(Pw2);
+                float distToEnd = (float)Math.Sqrt(pw1);
                 // Example: 3 from the segment start, 7 to its end, radius 2 gives index + 1 - (7 -
                 // 2)/(7 + 3) = index + 0.5.
-                return (index + 1.0f - ((DY - radius) / (DY + DX)));
+                return (index + 1.0f - ((distToEnd - radius) / (distToEnd + distToStart)));
             }
 
             // Otherwise find intercept with given radius
