@@ -64,7 +64,7 @@ Public Class FormProject
     ''' </summary>
     Public Sub DBChanged()
         Try
-            ActiveContext.InteractState = 0
+            ActiveContext.InteractState = AGEContext.InteractStates.Selecting
         Catch ex As Exception
         End Try
         ' Each card is made active and attached to the editor in turn, so every card is repainted
@@ -793,7 +793,7 @@ Public Class FormProject
         ' print as well.
         Static blnLastCommand As Boolean = False
 
-        ActiveContext.InteractState = 0
+        ActiveContext.InteractState = AGEContext.InteractStates.Selecting
         ' Mono's preview draws again while the setup dialog is open: that job is dropped.
         Static blnInSetup As Boolean = False
         If blnInSetup Then Return False
@@ -935,7 +935,7 @@ Public Class FormProject
     Private Sub FormProject_Deactivate(sender As Object, e As EventArgs) Handles Me.Deactivate
         'stoppiamo l'editing di scene
         If ActiveContext IsNot Nothing Then
-            ActiveContext.InteractState = 0
+            ActiveContext.InteractState = AGEContext.InteractStates.Selecting
         End If
     End Sub
     Private Sub FormProject_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
@@ -951,7 +951,7 @@ Public Class FormProject
         Dim blnModified As Boolean = Document.Modified
         ' Ending the interaction can commit a pending edit and mark the document modified. If that
         ' happens here, the closing check is run again so the user is asked about the new change.
-        ActiveContext.InteractState = 0
+        ActiveContext.InteractState = AGEContext.InteractStates.Selecting
         If Not blnModified And Document.Modified Then
             'stoppo la chiusura
             Document.view_Closing(sender, CType(e, System.ComponentModel.CancelEventArgs))
