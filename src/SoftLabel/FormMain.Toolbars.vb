@@ -73,9 +73,9 @@ Partial Public Class FormMain
         objFontStyle = FontStyle.Regular
         ' The FontStyle flags are Bold = 1, Italic = 2 and Underline = 4, so the sum combines
         ' them. Example: bold plus underline gives 5.
-        If BoldToolStripButton.Checked Then objFontStyle += 1 'FontStyle.Bold
-        If ItalicToolStripButton.Checked Then objFontStyle += 2 ' FontStyle.Italic
-        If UnderlineToolStripButton.Checked Then objFontStyle += 4 'FontStyle.Underline
+        If BoldToolStripButton.Checked Then objFontStyle += FontStyle.Bold
+        If ItalicToolStripButton.Checked Then objFontStyle += FontStyle.Italic
+        If UnderlineToolStripButton.Checked Then objFontStyle += FontStyle.Underline
         CType(ActiveMdiChild, FormProject).SetSelectionFontStyle(objFontStyle)
     End Sub
 
