@@ -84,12 +84,12 @@ Partial Public Class FormMain
         Me.m_menuItemC2.Enabled = (My.Settings.ActivationLevel <> My.MySettings.ActivationLevels.Light) And _
                                   (My.Settings.ForceDisableModels = False)
 
-        Me.m_menuItemFileOpen.ShortcutKeys = CType(Keys.Control Or Keys.O, Keys)
+        Me.m_menuItemFileOpen.ShortcutKeys = Keys.Control Or Keys.O
         Me.m_menuItemFileOpen.ShortcutKeyDisplayString = "Ctrl+O"
-        Me.m_menuItemFileSave.ShortcutKeys = CType(Keys.Control Or Keys.S, Keys)
+        Me.m_menuItemFileSave.ShortcutKeys = Keys.Control Or Keys.S
         Me.m_menuItemFileSave.ShortcutKeyDisplayString = "Ctrl+S"
         Me.m_menuItemFileSeparatorPrint.Visible = True
-        Me.m_menuItemFilePrint.ShortcutKeys = CType(Keys.Control Or Keys.P, Keys)
+        Me.m_menuItemFilePrint.ShortcutKeys = Keys.Control Or Keys.P
         Me.m_menuItemFilePrint.ShortcutKeyDisplayString = "Ctrl+P"
         Me.m_menuItemFilePrint.Visible = True
         Me.m_menuItemFilePrintPreview.Visible = True
@@ -190,10 +190,10 @@ Partial Public Class FormMain
         ' F1 and Ctrl+F1 are bound only when a help file is configured; otherwise both items stay
         ' hidden and unhandled.
         If bHasHelp Then
-            Me.m_menuItemHelpContents.ShortcutKeys = CType(Keys.F1, System.Windows.Forms.Keys)
+            Me.m_menuItemHelpContents.ShortcutKeys = Keys.F1
             Me.m_menuItemHelpContents.ShortcutKeyDisplayString = "F1"
             AddHandler m_menuItemHelpContents.Click, AddressOf Me.m_menuItemHelpContents_Click
-            Me.m_menuItemHelpSearch.ShortcutKeys = CType(Keys.F1 Or Keys.Control, System.Windows.Forms.Keys)
+            Me.m_menuItemHelpSearch.ShortcutKeys = Keys.F1 Or Keys.Control
             Me.m_menuItemHelpSearch.ShortcutKeyDisplayString = "Ctrl+F1"
             AddHandler m_menuItemHelpSearch.Click, AddressOf Me.m_menuItemHelpSearch_Click
         End If
