@@ -954,7 +954,7 @@ Public Class FormProject
         ActiveContext.InteractState = AGEContext.InteractStates.Selecting
         If Not blnModified And Document.Modified Then
             'stoppo la chiusura
-            Document.view_Closing(sender, CType(e, System.ComponentModel.CancelEventArgs))
+            Document.view_Closing(sender, e)
         End If
     End Sub
 
