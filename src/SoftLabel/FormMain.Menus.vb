@@ -421,8 +421,7 @@ SHOW_MANAGER:
 
     Private Sub m_menuItemFileProperties_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         If (Me.ActiveMdiChild Is Nothing) Then Return
-        Dim document As FormProject = DirectCast(Me.ActiveMdiChild, FormProject)
-        document.Execute("FileProperties")
+        DirectCast(Me.ActiveMdiChild, FormProject).Execute("FileProperties")
     End Sub
 
 #Region "Acquisition"
@@ -496,9 +495,8 @@ SHOW_MANAGER:
             DirectCast(e.ClickedItem, ToolStripButton).Checked = False
             Return
         End If
-        Dim document As FormProject = DirectCast(Me.ActiveMdiChild, FormProject)
         ' Each button's Tag holds the command string passed to Execute.
-        document.Execute(CStr(e.ClickedItem.Tag))
+        DirectCast(Me.ActiveMdiChild, FormProject).Execute(CStr(e.ClickedItem.Tag))
     End Sub
 
     Public Sub InsertItemClicked(ByVal strCommand As String)
