@@ -524,12 +524,10 @@ Public Class FormProject
     ''' </summary>
     Private Sub DisplayPercent(ByVal objFrm As FormMain, ByVal objR As RectangleF)
         Dim objDr As AGEDrawable = Me.ActiveContext.SelectedObjects.Item(0)
-        Dim objImage As AGEDrawableImage
         Dim sngFX, sngFY As Single
         Dim szf As SizeF
         If AGEContext.IsImage(objDr) Then
-            objImage = CType(objDr, AGEDrawableImage)
-            szf = objImage.OriginalSizeHI
+            szf = CType(objDr, AGEDrawableImage).OriginalSizeHI
             sngFX = objR.Width / szf.Width
             sngFY = objR.Height / szf.Height
             objFrm.StatusBarPanelPercent.Text = FormatPercent(sngFX, sngFY)
@@ -1104,11 +1102,9 @@ Public Class FormProject
                 .SelectedObjects(0).BackColor = objColor
                 .ObjectModified(.SelectedObjects(0))
                 If (.InteractState = AGEContext.InteractStates.TextEditing) Then
-                    Dim objColorBackColor As Color
-                    objColorBackColor = .SelectedObjects(0).BackColor
                     ' While curved text is edited, the edit box takes the fill colour, with
                     ' transparent shown as white.
-                    If objColorBackColor.ToArgb = Color.Transparent.ToArgb Then
+                    If .SelectedObjects(0).BackColor.ToArgb = Color.Transparent.ToArgb Then
                         ActiveTextEdit.BackColor = Color.White
                     Else
                         ActiveTextEdit.BackColor = .SelectedObjects(0).BackColor
@@ -1181,8 +1177,7 @@ Public Class FormProject
     ''' "[Price]".
     ''' </summary>
     Private Sub DBColumnsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Dim tsmn As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
-        Me.ActiveTextEdit.SelectedText = "[" + tsmn.Text + "]"
+        Me.ActiveTextEdit.SelectedText = "[" + CType(sender, ToolStripMenuItem).Text + "]"
         Me.ActiveTextEdit.Focus()
     End Sub
 
