@@ -323,7 +323,7 @@ Public Class FormProject
             'pulsanti testo
             blnEnabled = (enuAge = AGEContext.InteractStates.TextEditing)
 
-            ' The text formatting buttons are usable only in the InteractingCurvedText state.
+            ' The text formatting buttons are usable only in the TextEditing state.
             For Each objElement As Object In .ToolStripText.Items
                 objElement.Enabled = blnEnabled
             Next
