@@ -198,7 +198,7 @@ Public Class ModelSizeDialog
             If chkCheckPrinter.Checked Then
                 ' Exact size is requested only when a named paper is selected. An empty rectangle
                 ' means the printer does not support the format.
-                Dim rectPrintableArea As System.Drawing.RectangleF = mvar_fnCheck(objProject, CBool(cboPaperSizes.SelectedIndex > 0), False)
+                Dim rectPrintableArea As System.Drawing.RectangleF = mvar_fnCheck(objProject, cboPaperSizes.SelectedIndex > 0, False)
                 If rectPrintableArea.IsEmpty Then
                     lblStatus.Text = Syrivik.Resources.ResourceManager.Translate("Model_FormatNotSupported", "Formato non supportato dalla stampante attuale")
                     TheErrorProvider.SetError(lblStatus, lblStatus.Text)

@@ -70,7 +70,7 @@ Public Class ModelsDialog
         ' Visualizzo la finestra di dialogo
         If Me.DesignMode = False AndAlso My.Settings.HelpFile IsNot Nothing Then
             ' TheHelpProvider exists only under this same condition, as set in New.
-            TheHelpProvider.SetHelpKeyword(DirectCast(Me, Control), "ModelSelection.htm")
+            TheHelpProvider.SetHelpKeyword(Me, "ModelSelection.htm")
         End If
         ' strCode and blnRotate change only when the dialog closes with OK; otherwise the function
         ' returns False.
@@ -708,9 +708,9 @@ Public Class ModelsDialog
         If Not Me.DesignMode AndAlso My.Settings.HelpFile IsNot Nothing Then
             TheHelpProvider = New HelpProvider
             TheHelpProvider.HelpNamespace = My.Settings.HelpFile
-            TheHelpProvider.SetHelpNavigator(DirectCast(Me, Control), HelpNavigator.Topic)
-            TheHelpProvider.SetHelpKeyword(DirectCast(Me, Control), Me.Name & ".htm")
-            TheHelpProvider.SetShowHelp(DirectCast(Me, Control), True)
+            TheHelpProvider.SetHelpNavigator(Me, HelpNavigator.Topic)
+            TheHelpProvider.SetHelpKeyword(Me, Me.Name & ".htm")
+            TheHelpProvider.SetShowHelp(Me, True)
             Me.HelpButton = True
         End If
 
