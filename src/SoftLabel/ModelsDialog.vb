@@ -307,9 +307,8 @@ Public Class ModelsDialog
 
         objContext = mvar_objProject.Page
         objUnit = objContext.MeasurementUnit
-        Dim strUnitSymbol As String = objContext.MeasurementUnitSymbol
         ' Centimetri o Pollici
-        lblDimension.Text = Syrivik.Resources.ResourceManager.Translate("OBJ_Size", "Dimensioni") & " (" & strUnitSymbol & ")"
+        lblDimension.Text = Syrivik.Resources.ResourceManager.Translate("OBJ_Size", "Dimensioni") & " (" & objContext.MeasurementUnitSymbol & ")"
         Dim objSize As SizeF = objContext.HundredthInchSize
         ' 1) Rilevamento MARGINI
         ' =======================================================================

@@ -61,8 +61,7 @@ Public Class PrinterScaling
 			Return oStringWriter.ToString()
 		Catch expError As Exception
 			If Debugger.IsAttached = True Then
-				Dim showerror As DialogResult = MessageBox.Show(expError.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-				If showerror = DialogResult.Yes Then
+				If MessageBox.Show(expError.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 					MessageBox.Show(expError.InnerException.ToString(), "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 				End If
 			End If
@@ -83,8 +82,7 @@ Public Class PrinterScaling
 			If Debugger.IsAttached = True Then
 				' Empty input fails quietly, with no dialog.
 				If strXml <> "" Then
-					Dim showerror As DialogResult = MessageBox.Show(expError.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-					If showerror = DialogResult.Yes Then
+					If MessageBox.Show(expError.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 						MessageBox.Show(expError.InnerException.ToString(), "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 					End If
 				End If
