@@ -55,7 +55,7 @@ Public Class ModelSizeDialog
             PageOrigin = New PointF(objGroup.OffsetX, objGroup.OffsetY)
             FormatDim = objGroup.Size
 
-            Dim FirstLineY As Single, Seq As Integer = 0, SpacingH As Single = 0, SpacingW As Single = 0, SingleObjcW As Single = 0
+            Dim FirstLineY As Single, Seq As Integer = 0, SpacingH As Single = 0, SpacingW As Single = 0, RoundingRadius As Single = 0
             FirstLineY = PageOrigin.Y
             ' Infers the grid from object offsets, assuming objects are ordered row by row. Seq
             ' counts the objects in the first row. The first object on a new row gives the
@@ -99,12 +99,12 @@ Public Class ModelSizeDialog
             Else
                 cboFormatType.SelectedIndex = 0
                 If objSingleDrawable.GetType.Equals(GetType(Syrivik.Windows.Forms.AGE.AGEDrawableRectangle)) Then
-                    SingleObjcW = CType(objSingleDrawable, Syrivik.Windows.Forms.AGE.AGEDrawableRectangle).RoundingRadius
+                    RoundingRadius = CType(objSingleDrawable, Syrivik.Windows.Forms.AGE.AGEDrawableRectangle).RoundingRadius
                 End If
                 updwRoundingRadius.Enabled = True
             End If
-            ' An ellipse leaves SingleObjcW at 0, so the radius shows 0.
-            updwRoundingRadius.Value = Syrivik.Windows.Forms.AGE.AGEContext.HIToWorld(mvar_enuMeasUnits, SingleObjcW)
+            ' An ellipse leaves RoundingRadius at 0, so the radius shows 0.
+            updwRoundingRadius.Value = Syrivik.Windows.Forms.AGE.AGEContext.HIToWorld(mvar_enuMeasUnits, RoundingRadius)
 
             updwFormatW.Value = Syrivik.Windows.Forms.AGE.AGEContext.HIToWorld(mvar_enuMeasUnits, FormatDim.Width)
             updwFormatH.Value = Syrivik.Windows.Forms.AGE.AGEContext.HIToWorld(mvar_enuMeasUnits, FormatDim.Height)
@@ -119,7 +119,7 @@ Public Class ModelSizeDialog
             ' OK, so Cancel leaves it untouched.
             mvar_objProject = New ProjectContext
             mvar_objProject.IsModel = True
-            mvar_objProject.Resize(TheGraphicsEditor, PageDim, PageOrigin, objSingleDrawable.GetType, FormatDim, SingleObjcW, NumCols, NumRows, SpacingW, SpacingH, .MeasurementUnit, "Master", objSingleDrawable.PenWidth, objSingleDrawable.Printable)
+            mvar_objProject.Resize(TheGraphicsEditor, PageDim, PageOrigin, objSingleDrawable.GetType, FormatDim, RoundingRadius, NumCols, NumRows, SpacingW, SpacingH, .MeasurementUnit, "Master", objSingleDrawable.PenWidth, objSingleDrawable.Printable)
             Read(mvar_objProject)
 
 
