@@ -66,7 +66,7 @@ Public Class PropertiesDialog
         Dim lSize As SizeF
         Dim lresult As DialogResult
         Dim lradius As Single
-        Dim lcircle As AGEDrawableRectangle
+        Dim lrectangle As AGEDrawableRectangle
 
         Cursor.Current = Cursors.WaitCursor
         ' Only the first selected object is edited, and the modified flag restarts for each call.
@@ -78,7 +78,7 @@ Public Class PropertiesDialog
         lenuMeasUnits = objCtx.MeasurementUnit
         lstrMeasUnits = objCtx.MeasurementUnitSymbol
         lblnProject = Not objProject.IsModel
-        lcircle = Nothing
+        lrectangle = Nothing
 
         ' aggiorna i struct globali con i dati 
         ' dell'oggetto da modificare
@@ -166,8 +166,8 @@ Public Class PropertiesDialog
         updwMarginH.Enabled = lblnIsTextualStatic AndAlso Not TypeOf lobjDrawable Is AGEDrawableCurvedText
         If IsRectangle(lobjDrawable) Then
             ' la circonferenza
-            lcircle = CType(lobjDrawable, AGEDrawableRectangle)
-            updwRoundingRadius.Value = CType(HIToWorld(mvar_enuMeasUnits, lcircle.RoundingRadius), Decimal)
+            lrectangle = CType(lobjDrawable, AGEDrawableRectangle)
+            updwRoundingRadius.Value = CType(HIToWorld(mvar_enuMeasUnits, lrectangle.RoundingRadius), Decimal)
             updwRoundingRadius.Enabled = True
         Else
             updwRoundingRadius.Value = 0
@@ -259,11 +259,11 @@ Public Class PropertiesDialog
             lobjDrawable.Margins = lMargini
         End If
 
-        If Not lcircle Is Nothing Then
+        If Not lrectangle Is Nothing Then
             lradius = WorldToHI(mvar_enuMeasUnits, CType(updwRoundingRadius.Value, Double))
-            If lcircle.RoundingRadius <> lradius Then
+            If lrectangle.RoundingRadius <> lradius Then
                 lblnDrawableModified = True
-                lcircle.RoundingRadius = lradius
+                lrectangle.RoundingRadius = lradius
             End If
         End If
 
