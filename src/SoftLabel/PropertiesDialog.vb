@@ -57,7 +57,7 @@ Public Class PropertiesDialog
         Dim lblnIsTextualStatic As Boolean
         Dim lblnEditableInProject As Boolean
         Dim lenuMeasUnits As AssignableMeasurementUnits
-        Dim larrProperties As System.Collections.DictionaryEntry
+        Dim lobjProperty As System.Collections.DictionaryEntry
         Dim lobjDrawable As AGEDrawable
         Dim lstrMeasUnits As String
         Dim lblnProject As Boolean
@@ -183,10 +183,10 @@ Public Class PropertiesDialog
         ' modify only if the document is a project
         lblnEditableInProject = False
         ' Only the "EditableInProject" key is read, and its absence means not editable.
-        For Each larrProperties In lobjDrawable.Properties
-            Select Case larrProperties.Key
+        For Each lobjProperty In lobjDrawable.Properties
+            Select Case lobjProperty.Key
                 Case "EditableInProject"
-                    lblnEditableInProject = CType(larrProperties.Value, Boolean)
+                    lblnEditableInProject = CType(lobjProperty.Value, Boolean)
             End Select
         Next
         chkEditableInProject.Checked = lblnEditableInProject
