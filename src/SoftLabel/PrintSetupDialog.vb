@@ -55,13 +55,13 @@ Public Class PrintSetupDialog
             mvar_enuMeasUnits = .MeasurementUnit
             mvar_strUnits = .MeasurementUnitSymbol
             intNumFormats = objProject.Context.Count
-            Dim objdg As AGEDrawableGroupReference = .AllObjects.Item(0), fltLastTop As Single = objdg.OffsetY
+            Dim objdg As AGEDrawableGroupReference = .AllObjects.Item(0), fltFirstTop As Single = objdg.OffsetY
             ' Columns are counted as the leading objects that share the first object's OffsetY.
             ' This relies on AllObjects being ordered row by row and holding at least one object.
             mvar_intNumCols = 0
             For Each objdg In .AllObjects
 
-                If objdg.OffsetY <> fltLastTop Then Exit For
+                If objdg.OffsetY <> fltFirstTop Then Exit For
                 mvar_intNumCols += 1
             Next
             ' With 12 objects and 4 on the first row, this gives 12 \ 4 = 3 rows.
