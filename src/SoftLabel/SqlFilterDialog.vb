@@ -152,9 +152,9 @@ Public Class SqlFilterDialog
             If e.ColumnIndex = TheGrid.Columns.Item("Op").Index Then
                 ' IS NOT NULL takes no operand. The operand is cleared and made read-only so the
                 ' OK check skips it. The string must match the operator's display text.
-                Dim isn As Boolean = (TheGrid.Item(e.ColumnIndex, e.RowIndex).Value = "IS NOT NULL")
+                Dim isNotNull As Boolean = (TheGrid.Item(e.ColumnIndex, e.RowIndex).Value = "IS NOT NULL")
                 Dim celldata As DataGridViewCell = TheGrid.Item("Operand", e.RowIndex)
-                If isn Then
+                If isNotNull Then
                     celldata.Value = ""
                     celldata.Style.BackColor = TheGrid.BackColor
                     celldata.Style.SelectionBackColor = TheGrid.BackgroundColor
@@ -162,7 +162,7 @@ Public Class SqlFilterDialog
                     celldata.Style.BackColor = TheGrid.DefaultCellStyle.BackColor
                     celldata.Style.SelectionBackColor = TheGrid.DefaultCellStyle.SelectionBackColor
                 End If
-                celldata.ReadOnly = isn
+                celldata.ReadOnly = isNotNull
             End If
         Catch ex As Exception
 
