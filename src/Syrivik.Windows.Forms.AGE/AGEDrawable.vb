@@ -39,7 +39,7 @@ Public MustInherit Class AGEDrawable
 
         ' The pen is assigned first because PenColor, PenWidth and the hatch brush all
         ' dereference mvar_objPen. The default width is 1 / 2.54, about 0.394 working units.
-        Pen = New Pen(Color.Black, CSng(1 / 2.54F))
+        Pen = New Pen(Color.Black, 1 / 2.54F)
         BackColor = Color.Transparent
 
         ' The dashed outline pen is shared by all instances and created by the first one. A
@@ -743,7 +743,7 @@ Public MustInherit Class AGEDrawable
         ElseIf Not HatchStyle = -1 Then
             ' If the hatch foreground is transparent, the pen color is used instead. IIf
             ' evaluates both arguments, so PenColor is always read here.
-            Brush = New HatchBrush(CType(HatchStyle, HatchStyle), CType(IIf(HatchForeColorArgb = Color.Transparent.ToArgb, PenColor, mvar_clrHatchForeColor), Color), mvar_clrBackColor)
+            Brush = New HatchBrush(HatchStyle, CType(IIf(HatchForeColorArgb = Color.Transparent.ToArgb, PenColor, mvar_clrHatchForeColor), Color), mvar_clrBackColor)
         Else
             ' Colors are compared by ARGB value because Color equality also compares names. A
             ' FromArgb color with Transparent's value would otherwise not match.
@@ -771,7 +771,7 @@ Public MustInherit Class AGEDrawable
 
     <XmlAttribute("BackColor")> Public Property BackColorArgb() As Integer
         Get
-            Return CInt(BackColor.ToArgb())
+            Return BackColor.ToArgb()
         End Get
         Set(ByVal objValue As Integer)
             BackColor = Color.FromArgb(objValue)
@@ -808,7 +808,7 @@ Public MustInherit Class AGEDrawable
 
     <XmlAttribute("HatchForeColor")> Public Property HatchForeColorArgb() As Integer
         Get
-            Return CInt(HatchForeColor.ToArgb())
+            Return HatchForeColor.ToArgb()
         End Get
         Set(ByVal objValue As Integer)
             HatchForeColor = Color.FromArgb(objValue)
@@ -902,7 +902,7 @@ Public MustInherit Class AGEDrawable
 
     <XmlAttribute("PenColor")> Public Property PenColorArgb() As Integer
         Get
-            Return CInt(PenColor.ToArgb())
+            Return PenColor.ToArgb()
         End Get
         Set(ByVal objValue As Integer)
             PenColor = Color.FromArgb(objValue)

@@ -140,7 +140,7 @@ Imports J4L.RBarcode
                 sngRealLength = sngStartOffset
 
                 objfullPath = New Drawing2D.GraphicsPath(FillMode.Winding)
-                sngEndOffset = CSng(objCT.GetPathText(objfullPath, curText, curTextPiece.Font, sngStartOffset, Syrivik.Drawing.Drawing2D.TextPosition.Centered))
+                sngEndOffset = objCT.GetPathText(objfullPath, curText, curTextPiece.Font, sngStartOffset, Syrivik.Drawing.Drawing2D.TextPosition.Centered)
                 sngStartOffset = sngEndOffset
 
                 ' An end at or before the start means the piece crossed the end of the lap, so
@@ -167,7 +167,7 @@ Imports J4L.RBarcode
                 curText = curTextPiece.DisplayText
                 If (y = mvar_objTextLines(x).Pieces.Count - 1) And (x < lastLine) Then curText &= " "
                 objfullPath = New Drawing2D.GraphicsPath(FillMode.Winding)
-                sngStartOffset = CSng(objCT.GetPathText(objfullPath, curText, curTextPiece.Font, sngStartOffset, Syrivik.Drawing.Drawing2D.TextPosition.Centered))
+                sngStartOffset = objCT.GetPathText(objfullPath, curText, curTextPiece.Font, sngStartOffset, Syrivik.Drawing.Drawing2D.TextPosition.Centered)
                 curTextPiece.Path = objfullPath
 
             Next

@@ -262,7 +262,7 @@ Public Class AGEDrawableText
                     ' String
                     Dim strValue As Object = objPiece.DisplayText
                     'Descent-Maß Berechnen
-                    Dim sngDescent As Single = CSng(.GetHeight() / .FontFamily.GetEmHeight(.Style) * .FontFamily.GetCellDescent(.Style))
+                    Dim sngDescent As Single = .GetHeight() / .FontFamily.GetEmHeight(.Style) * .FontFamily.GetCellDescent(.Style)
                     ' Charrange
                     Dim arrRange() As CharacterRange = {New CharacterRange(0, CInt(strValue.Length))}
                     ' FeedCharacterRange

@@ -34,7 +34,7 @@ Public Class BarcodePropertySheet
         updwNarrowLineWidth.Minimum = HIToWorld(mvar_enuMeasUnits, WorldToHI(AssignableMeasurementUnits.Millimeters, 0.17))
         updwNarrowLineWidth.Maximum = HIToWorld(mvar_enuMeasUnits, WorldToHI(AssignableMeasurementUnits.Millimeters, 10.0))
         updwNarrowLineWidth.UnitLabelText = strUnits
-        updwNarrowLineWidth.Enabled = CType(objBC.BarcodeType, J4L.RBarcode.Rbarcode1D.tbarType) <> J4L.RBarcode.Rbarcode1D.tbarType.bc_Code93
+        updwNarrowLineWidth.Enabled = objBC.BarcodeType <> J4L.RBarcode.Rbarcode1D.tbarType.bc_Code93
         chkBarCheckCharacter.Checked = objBC.BarCheckCharacter
         ' Called directly because setting Checked to its current value raises no event, and the
         ' preview would keep its old setting.
@@ -58,7 +58,7 @@ Public Class BarcodePropertySheet
 
         ' The type is found by its enum name because the list is sorted and the indexes do not
         ' follow the enum values.
-        Me.cboBarcodeType.SelectedIndex = Me.cboBarcodeType.FindStringExact([Enum].GetName(GetType(J4L.RBarcode.Rbarcode1D.tbarType), CType(objBC.BarcodeType, J4L.RBarcode.Rbarcode1D.tbarType)))
+        Me.cboBarcodeType.SelectedIndex = Me.cboBarcodeType.FindStringExact([Enum].GetName(GetType(J4L.RBarcode.Rbarcode1D.tbarType), objBC.BarcodeType))
         ' Called directly because the index may not have changed. This refreshes the sub-type,
         ' start/stop and text controls for the loaded type.
         cboBarcodeType_SelectedIndexChanged(Nothing, Nothing)
@@ -87,7 +87,7 @@ Public Class BarcodePropertySheet
         End If
 
         If CType(objBC.BarUPCESytem, Integer) <> CType(ctlBC.BarUPCESytem, Integer) Then
-            objBC.BarUPCESytem = CType(ctlBC.BarUPCESytem, J4L.RBarcode.Rbarcode1D.tUPCESystem)
+            objBC.BarUPCESytem = ctlBC.BarUPCESytem
             bRead = True
         End If
 
