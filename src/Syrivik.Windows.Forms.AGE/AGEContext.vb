@@ -392,8 +392,7 @@ Public Class AGEContext
 
   Public ReadOnly Property HundredthInchSize() As SizeF
     Get
-      Dim objHISize As New SizeF(mvar_objHISize)
-      Return objHISize
+      Return New SizeF(mvar_objHISize)
     End Get
   End Property
 
