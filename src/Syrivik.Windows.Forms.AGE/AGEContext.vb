@@ -2368,7 +2368,7 @@ BreakLabel:
            mvar_sngActualX, mvar_sngActualY)
           RaiseEvent ObjectResizing(objRect)
         Case InteractStates.AddNewResize
-          objRect = mvar_objToBeAdded.DrawConstructingOutline(e.Graphics, 4, mvar_sngActualX, mvar_sngActualY)
+          objRect = mvar_objToBeAdded.DrawConstructingOutline(e.Graphics, GrabHandle.SE, mvar_sngActualX, mvar_sngActualY)
           RaiseEvent ObjectResizing(objRect)
       End Select
       ' Handles are drawn in pixels, so the scale transform is removed first.

@@ -740,7 +740,7 @@ Public MustInherit Class AGEDrawable
     Private Sub SetTheBrush()
         If Not Texture Is Nothing Then
             Brush = New TextureBrush(Texture, TextureWrapMode)
-        ElseIf Not HatchStyle = -1 Then
+        ElseIf Not HatchStyle = HatchStyleNone Then
             ' If the hatch foreground is transparent, the pen color is used instead. IIf
             ' evaluates both arguments, so PenColor is always read here.
             Brush = New HatchBrush(HatchStyle, CType(IIf(HatchForeColorArgb = Color.Transparent.ToArgb, PenColor, mvar_clrHatchForeColor), Color), mvar_clrBackColor)
@@ -780,13 +780,13 @@ Public MustInherit Class AGEDrawable
 
 
     Private mvar_clrHatchForeColor As Color = Color.Transparent
-    Private mvar_intHatchStyle As Int32 = -1
+    Private mvar_intHatchStyle As Int32 = HatchStyleNone
     ''' <summary>
     ''' When a hatch is set and both the hatch foreground and the pen are transparent, the
     ''' foreground becomes black so the hatch stays visible. The brush is rebuilt in every case.
     ''' </summary>
     Private Sub AdjustHatchForeColor()
-        If mvar_intHatchStyle <> -1 Then
+        If mvar_intHatchStyle <> HatchStyleNone Then
             If HatchForeColorArgb = Color.Transparent.ToArgb Then
                 If PenColorArgb = Color.Transparent.ToArgb Then
                     mvar_clrHatchForeColor = Color.Black

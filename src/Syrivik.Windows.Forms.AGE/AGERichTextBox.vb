@@ -64,7 +64,7 @@ Imports System.Windows.Forms
         objHandleRef = New HandleRef(Me, Me.Handle)
         ' Redraw stays off while the selection jumps from character to character, which would
         ' otherwise flicker.
-        Me.SendMessage(objHandleRef, 11, 0, IntPtr.Zero)
+        Me.SendMessage(objHandleRef, WM_SETREDRAW, 0, IntPtr.Zero)
         'hält die bisherige Event-Maske fest
         objOldEventMask = Me.SendMessage(objHandleRef, Me.EM_GETEVENTMASK, 0, IntPtr.Zero)
 
@@ -140,7 +140,7 @@ Imports System.Windows.Forms
         'Die alte Auswahl wiederherstellen
         Me.Select(intOriginalStart, intEndOfSelection - intOriginalStart)
         ' Neuzeichnen aktivieren (WM_SETREDRAW)
-        Me.SendMessage(objHandleRef, 11, 1, IntPtr.Zero)
+        Me.SendMessage(objHandleRef, WM_SETREDRAW, 1, IntPtr.Zero)
         ' Layout
         Me.ResumeLayout()
         ' Invalidate
@@ -174,7 +174,7 @@ Imports System.Windows.Forms
         Me.SuspendLayout()
         'Neuzeichnen deaktivieren (WM_SETREDRAW)
         objHandleRef = New HandleRef(Me, Me.Handle)
-        Me.SendMessage(objHandleRef, 11, 0, IntPtr.Zero)
+        Me.SendMessage(objHandleRef, WM_SETREDRAW, 0, IntPtr.Zero)
         'hält die bisherige Event-Maske fest
         objOldEventMask = Me.SendMessage(objHandleRef, Me.EM_GETEVENTMASK, 0, IntPtr.Zero)
 
@@ -235,7 +235,7 @@ Imports System.Windows.Forms
         'Die alte Auswahl wiederherstellen
         Me.Select(intOriginalStart, intEndOfSelection - intOriginalStart)
         ' Neuzeichnen aktivieren (WM_SETREDRAW)
-        Me.SendMessage(objHandleRef, 11, 1, IntPtr.Zero)
+        Me.SendMessage(objHandleRef, WM_SETREDRAW, 1, IntPtr.Zero)
         ' Layout
         Me.ResumeLayout()
         ' Invalidate
@@ -276,7 +276,7 @@ Imports System.Windows.Forms
         Me.SuspendLayout()
         'Neuzeichnen deaktivieren (WM_SETREDRAW)
         objHandleRef = New HandleRef(Me, Me.Handle)
-        Me.SendMessage(objHandleRef, 11, 0, IntPtr.Zero)
+        Me.SendMessage(objHandleRef, WM_SETREDRAW, 0, IntPtr.Zero)
         'hält die bisherige Event-Maske fest
         objOldEventMask = Me.SendMessage(objHandleRef, Me.EM_GETEVENTMASK, 0, IntPtr.Zero)
 
@@ -343,7 +343,7 @@ Imports System.Windows.Forms
         'Die alte Auswahl wiederherstellen
         Me.Select(intOriginalStart, intEndOfSelection - intOriginalStart)
         ' Neuzeichnen aktivieren (WM_SETREDRAW)
-        Me.SendMessage(objHandleRef, 11, 1, IntPtr.Zero)
+        Me.SendMessage(objHandleRef, WM_SETREDRAW, 1, IntPtr.Zero)
         ' Layout
         Me.ResumeLayout()
         ' Invalidate
