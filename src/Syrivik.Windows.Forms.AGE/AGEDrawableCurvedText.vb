@@ -85,28 +85,28 @@ Imports J4L.RBarcode
         Dim objfullPath As New Drawing2D.GraphicsPath(FillMode.Winding), objRectF As RectangleF = New RectangleF(New PointF(0.0!, 0.0!), Bounds.Size)
 
         If TextPosition = TextLayout.BelowCurve Then
-            Dim sngDescentDistance As Single = 0.0!
+            Dim sngAscentDistance As Single = 0.0!
             For Each curTextLine In mvar_objTextLines
                 For Each curTextPiece In curTextLine.Pieces
                     ' Converts the cell ascent from font design units to pixels. For example,
                     ' ascent 1800, em height 2048 and line height 20 give about 17.6.
                     Dim sngDist As Single = curTextPiece.Font.FontFamily.GetCellAscent(curTextPiece.Font.Style) * (curTextPiece.Font.GetHeight / curTextPiece.Font.FontFamily.GetEmHeight(curTextPiece.Font.Style))
-                    If sngDist > sngDescentDistance Then sngDescentDistance = sngDist
+                    If sngDist > sngAscentDistance Then sngAscentDistance = sngDist
                 Next
             Next
-            objRectF.Inflate(-sngDescentDistance - sngMargin, -sngDescentDistance - sngMargin)
+            objRectF.Inflate(-sngAscentDistance - sngMargin, -sngAscentDistance - sngMargin)
             ' Both signs are flipped with the origin at the far corner, so the path starts on
             ' the opposite side of the ellipse from the above-curve path.
             objfullPath.AddEllipse(objRectF.X + objRectF.Width, objRectF.Y + objRectF.Height, -objRectF.Width, -objRectF.Height)
         Else
-            Dim sngAcsentDistance As Single = 0.0!
+            Dim sngDescentDistance As Single = 0.0!
             For Each curTextLine In mvar_objTextLines
                 For Each curTextPiece In curTextLine.Pieces
                     Dim sngDist As Single = curTextPiece.Font.FontFamily.GetCellDescent(curTextPiece.Font.Style) * (curTextPiece.Font.GetHeight / curTextPiece.Font.FontFamily.GetEmHeight(curTextPiece.Font.Style))
-                    If sngDist > sngAcsentDistance Then sngAcsentDistance = sngDist
+                    If sngDist > sngDescentDistance Then sngDescentDistance = sngDist
                 Next
             Next
-            objRectF.Inflate(-sngAcsentDistance - sngMargin, -sngAcsentDistance - sngMargin)
+            objRectF.Inflate(-sngDescentDistance - sngMargin, -sngDescentDistance - sngMargin)
             ' Only the height is flipped, so this path runs in the opposite direction to the
             ' below-curve one.
             objfullPath.AddEllipse(objRectF.X, objRectF.Y + objRectF.Height, objRectF.Width, -objRectF.Height)
