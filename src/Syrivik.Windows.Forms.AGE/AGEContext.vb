@@ -701,7 +701,7 @@ Public Class AGEContext
   ''' values half up. Without blnLocationToo the size is taken at zoom 1.
   ''' </summary>
   Private Sub AdjustTextEditBox(ByVal objTextEdit As AGERichTextBox, ByVal objDrText As AGEDrawableText, ByVal dblZF As Double, ByVal blnLocationToo As Boolean)
-    Dim objMargins As SizeF, objTextSZ As New Size, objTextLoc As PointF, sngHIWidth, sngHIHeight, sngPenWidth, sngZF As Single
+    Dim objMargins As SizeF, objTextSZ As New Size, objTextLoc As PointF, sngPixelWidth, sngPixelHeight, sngPenWidth, sngZF As Single
     Dim sngXScreenResolution, sngYScreenResolution As Single, objBackColor As Color
 
     objMargins = objDrText.UsableMargins
@@ -727,11 +727,11 @@ Public Class AGEContext
       ' The editor is not rotated, so for rotated text it is kept inside the page's pixel
       ' bounds.
       If objDrText.HasRotations Then
-        sngHIWidth = Fix(mvar_objHISize.Width * dblZF * mvar_sngDpiX / 100.0# + 0.5)
-        sngHIHeight = Fix(mvar_objHISize.Height * dblZF * mvar_sngDpiY / 100.0# + 0.5)
-        If objTextLoc.X + objTextEdit.Width > sngHIWidth Then objTextLoc.X = sngHIWidth - objTextEdit.Width
+        sngPixelWidth = Fix(mvar_objHISize.Width * dblZF * mvar_sngDpiX / 100.0# + 0.5)
+        sngPixelHeight = Fix(mvar_objHISize.Height * dblZF * mvar_sngDpiY / 100.0# + 0.5)
+        If objTextLoc.X + objTextEdit.Width > sngPixelWidth Then objTextLoc.X = sngPixelWidth - objTextEdit.Width
         If objTextLoc.X < 0 Then objTextLoc.X = 0
-        If objTextLoc.Y + objTextEdit.Height > sngHIHeight Then objTextLoc.Y = sngHIHeight - objTextEdit.Height
+        If objTextLoc.Y + objTextEdit.Height > sngPixelHeight Then objTextLoc.Y = sngPixelHeight - objTextEdit.Height
         If objTextLoc.Y < 0 Then objTextLoc.Y = 0
       End If
       objTextEdit.Left = objTextLoc.X : objTextEdit.Top = objTextLoc.Y
@@ -852,7 +852,7 @@ Public Class AGEContext
   End Sub
 
   Private Function TryInternalStructureSelection(ByVal objPos As Point) As Boolean
-    Dim intTextLenght As Integer
+    Dim intCharIndex As Integer
     Dim objDrText As AGEDrawableText
     Dim objTextEdit As AGERichTextBox
 
@@ -867,15 +867,15 @@ Public Class AGEContext
     objDrText.IsGhost = True
     AdjustTextEditBox(objTextEdit, CType(SelectedObjects(0), AGEDrawableText), mvar_dblZoomFactor, True)
     objTextEdit.SelectionLength = 0
-    intTextLenght = objTextEdit.GetCharIndexFromPosition(objPos)
+    intCharIndex = objTextEdit.GetCharIndexFromPosition(objPos)
     ' GetCharIndexFromPosition gives the last character for clicks past the end; a click right
     ' of it puts the caret after it.
-    If intTextLenght = objTextEdit.TextLength - 1 Then
-      If objTextEdit.GetPositionFromCharIndex(intTextLenght).X < objPos.X Then
-        intTextLenght = objTextEdit.TextLength
+    If intCharIndex = objTextEdit.TextLength - 1 Then
+      If objTextEdit.GetPositionFromCharIndex(intCharIndex).X < objPos.X Then
+        intCharIndex = objTextEdit.TextLength
       End If
     End If
-    objTextEdit.SelectionStart = intTextLenght
+    objTextEdit.SelectionStart = intCharIndex
     Return True
   End Function
 
@@ -1935,11 +1935,11 @@ case_Selecting:
           ' restored before this click is handled as a selection click.
           Dim enuActiveGrab As GrabHandle = mvar_enuActiveGrab
           Dim enuActiveGrabDisplay As GrabHandle = mvar_enuActiveGrabDisplay
-          Dim iUnderCursor As AGEDrawable = mvar_objUnderCursor
+          Dim objUnderCursor As AGEDrawable = mvar_objUnderCursor
           InteractState = InteractStates.Selecting
           mvar_enuActiveGrab = enuActiveGrab
           mvar_enuActiveGrabDisplay = enuActiveGrabDisplay
-          mvar_objUnderCursor = iUnderCursor
+          mvar_objUnderCursor = objUnderCursor
           GoTo case_Selecting
         End If
     End Select
@@ -2310,9 +2310,9 @@ BreakLabel:
     Dim objDr As AGEDrawable, objRect As RectangleF, intCount As Integer, objChipSize As Point
     Dim sngHundredthInchToPixelX, sngHundredthInchToPixelY As Single, sngX As Single, sngY As Single
     Dim sngDeltaX, sngDeltaY As Single, sngBaselineX As Single, sngBaselineY As Single, objCenter As PointF
-    Dim objP() As PointF, objTextDr As AGEDrawableSegment, sngFlipped(1) As Object
+    Dim objP() As PointF, objSegmentDr As AGEDrawableSegment, sngFlipped(1) As Object
     Dim intCount1 As Integer, objGr As AGEDrawableGroupReference
-    Dim sngArr(1) As Boolean, objRect1 As New Rectangle, objPen As System.Drawing.Pen, intIndex As Integer
+    Dim blnResizable(1) As Boolean, objRect1 As New Rectangle, objPen As System.Drawing.Pen, intIndex As Integer
     Dim enuActiveGrab As GrabHandle, sngX1, sngY1, sngX2, sngY2 As Single
     Dim objPath As System.Drawing.Drawing2D.GraphicsPath, objRgn As Region, objObjectUnderCursor As AGEDrawable
 
@@ -2375,7 +2375,7 @@ BreakLabel:
       e.Graphics.ResetTransform()
       intCount = SelectedObjects.Count
       If intCount > 0 Then
-        sngArr(0) = Not SelectedObjects.HasRotations
+        blnResizable(0) = Not SelectedObjects.HasRotations
         If intCount > 1 OrElse Not TypeOf SelectedObjects(0) Is AGEDrawableSegment Then
           ' group of dr: we paint a frame
           objP = SelectedObjects.BoundingPolygon
@@ -2390,31 +2390,31 @@ BreakLabel:
         ElseIf intCount = 1 Then
           ' A segment gets handles only at its two end points, placed on the corners that match
           ' its flips.
-          objTextDr = CType(SelectedObjects(0), AGEDrawableSegment)
+          objSegmentDr = CType(SelectedObjects(0), AGEDrawableSegment)
           For intIndex = 0 To 7
             mvar_objGrabHandle(intIndex) = Rectangle.Empty
           Next
-          If objTextDr.FlipHorizontal Then
-            If objTextDr.FlipVertical Then
-              mvar_objGrabHandle(4) = CreateGrabHandle(sngHundredthInchToPixelX * objTextDr.X1, sngHundredthInchToPixelY * objTextDr.Y1)
-              mvar_objGrabHandle(0) = CreateGrabHandle(sngHundredthInchToPixelX * objTextDr.X2, sngHundredthInchToPixelY * objTextDr.Y2)
+          If objSegmentDr.FlipHorizontal Then
+            If objSegmentDr.FlipVertical Then
+              mvar_objGrabHandle(4) = CreateGrabHandle(sngHundredthInchToPixelX * objSegmentDr.X1, sngHundredthInchToPixelY * objSegmentDr.Y1)
+              mvar_objGrabHandle(0) = CreateGrabHandle(sngHundredthInchToPixelX * objSegmentDr.X2, sngHundredthInchToPixelY * objSegmentDr.Y2)
             Else
-              mvar_objGrabHandle(6) = CreateGrabHandle(sngHundredthInchToPixelX * objTextDr.X1, sngHundredthInchToPixelY * objTextDr.Y1)
-              mvar_objGrabHandle(2) = CreateGrabHandle(sngHundredthInchToPixelX * objTextDr.X2, sngHundredthInchToPixelY * objTextDr.Y2)
+              mvar_objGrabHandle(6) = CreateGrabHandle(sngHundredthInchToPixelX * objSegmentDr.X1, sngHundredthInchToPixelY * objSegmentDr.Y1)
+              mvar_objGrabHandle(2) = CreateGrabHandle(sngHundredthInchToPixelX * objSegmentDr.X2, sngHundredthInchToPixelY * objSegmentDr.Y2)
             End If
-          ElseIf objTextDr.FlipVertical Then
-            mvar_objGrabHandle(2) = CreateGrabHandle(sngHundredthInchToPixelX * objTextDr.X1, sngHundredthInchToPixelY * objTextDr.Y1)
-            mvar_objGrabHandle(6) = CreateGrabHandle(sngHundredthInchToPixelX * objTextDr.X2, sngHundredthInchToPixelY * objTextDr.Y2)
+          ElseIf objSegmentDr.FlipVertical Then
+            mvar_objGrabHandle(2) = CreateGrabHandle(sngHundredthInchToPixelX * objSegmentDr.X1, sngHundredthInchToPixelY * objSegmentDr.Y1)
+            mvar_objGrabHandle(6) = CreateGrabHandle(sngHundredthInchToPixelX * objSegmentDr.X2, sngHundredthInchToPixelY * objSegmentDr.Y2)
           Else
-            mvar_objGrabHandle(0) = CreateGrabHandle(sngHundredthInchToPixelX * objTextDr.X1, sngHundredthInchToPixelY * objTextDr.Y1)
-            mvar_objGrabHandle(4) = CreateGrabHandle(sngHundredthInchToPixelX * objTextDr.X2, sngHundredthInchToPixelY * objTextDr.Y2)
+            mvar_objGrabHandle(0) = CreateGrabHandle(sngHundredthInchToPixelX * objSegmentDr.X1, sngHundredthInchToPixelY * objSegmentDr.Y1)
+            mvar_objGrabHandle(4) = CreateGrabHandle(sngHundredthInchToPixelX * objSegmentDr.X2, sngHundredthInchToPixelY * objSegmentDr.Y2)
           End If
         End If
         For intIndex = 0 To 7
           ' White handles mean the selection can be resized; inverted ones mean it is rotated
           ' and cannot be.
-          e.Graphics.FillRectangle(IIf(sngArr(0), Brushes.White, Brushes.Black), mvar_objGrabHandle(intIndex))
-          e.Graphics.DrawRectangle(IIf(sngArr(0), Pens.Black, Pens.White), mvar_objGrabHandle(intIndex))
+          e.Graphics.FillRectangle(IIf(blnResizable(0), Brushes.White, Brushes.Black), mvar_objGrabHandle(intIndex))
+          e.Graphics.DrawRectangle(IIf(blnResizable(0), Pens.Black, Pens.White), mvar_objGrabHandle(intIndex))
         Next
         ' The last selected object, which the Align and Center methods use as reference, gets
         ' dark blue corner marks.

@@ -855,17 +855,17 @@ Public MustInherit Class AGEDrawable
             ' An empty string is written when there is no texture, which the setter reads back
             ' as Nothing.
             If Texture Is Nothing Then Return ""
-            Dim imageString As New AGEDrawableImage(Texture, True)
-            Return imageString.ImageXml
+            Dim objImage As New AGEDrawableImage(Texture, True)
+            Return objImage.ImageXml
         End Get
         Set(ByVal value As String)
             ' An empty or missing attribute means no texture.
             If String.IsNullOrEmpty(value) Then
                 Texture = Nothing
             Else
-                Dim imageString As New AGEDrawableImage
-                imageString.ImageXml = value
-                Texture = imageString.Image
+                Dim objImage As New AGEDrawableImage
+                objImage.ImageXml = value
+                Texture = objImage.Image
             End If
 
         End Set
@@ -1188,9 +1188,9 @@ Public MustInherit Class AGEDrawable
         If Not IsGhost AndAlso RotationAngle <> 0 Then
             Dim path As New GraphicsPath
             path.AddPolygon(BoundingPolygon)
-            Dim ReG As New Region(path)
-            ReG.Intersect(objRect)
-            Return Not ReG.IsEmpty(gr)
+            Dim objRgn As New Region(path)
+            objRgn.Intersect(objRect)
+            Return Not objRgn.IsEmpty(gr)
         Else
             Return Bounds.IntersectsWith(objRect)
         End If

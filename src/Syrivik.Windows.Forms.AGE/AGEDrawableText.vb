@@ -291,21 +291,21 @@ Public Class AGEDrawableText
                 End With
             Next
             ' MaxBreite und benötigte X-Verschiebung ermitteln
-            Dim sngMaxWidth As Single = 0
+            Dim sngOffsetX As Single = 0
             ' Left and any other alignment keep an offset of 0. With 100 units available and
             ' 60 used, Center shifts by 20 and Right by 40.
             Select Case objLine.Alignment
                 Case HorizontalAlignment.Center
-                    sngMaxWidth = (objRc.Width - sngPosX) / 2
+                    sngOffsetX = (objRc.Width - sngPosX) / 2
                 Case HorizontalAlignment.Right
-                    sngMaxWidth = objRc.Width - sngPosX
+                    sngOffsetX = objRc.Width - sngPosX
             End Select
             ' A line wider than the text rectangle is not shifted left; its overflow on the
             ' right is cut by the clip in Draw.
-            If sngMaxWidth < 0.0F Then sngMaxWidth = 0.0F
+            If sngOffsetX < 0.0F Then sngOffsetX = 0.0F
             'X-Versatz einsetzen
             For Each objPiece As AGETextPiece In objLine.Pieces
-                objPiece.Location.X += sngMaxWidth
+                objPiece.Location.X += sngOffsetX
                 ' Location.Y was set to minus the ascent. Adding the line's largest ascent
                 ' puts every piece's baseline at the same height, so a smaller font sits lower
                 ' by the difference.
