@@ -147,8 +147,8 @@ Public Class TorviTixSerializer
     Private mvar_enuMeasurementUnit As AGEContext.MeasurementUnits = AGEContext.MeasurementUnits.Undefined 'temp
     Private mvar_strMeasurementUnitSymbol As String 'temp
     Private mvar_dblWorldToHundredthInch As Double  'temp
-    Private mvar_dblWorldWidth As Single            'temp
-    Private mvar_dblWorldHeight As Single           'temp
+    Private mvar_sngWorldWidth As Single            'temp
+    Private mvar_sngWorldHeight As Single           'temp
     ''' <summary>
     ''' The order here is the order the element mappings are added to the Objects overrides.
     ''' </summary>
@@ -230,11 +230,11 @@ Public Class TorviTixSerializer
         For Each typToserialize As Type In svar_typClassesToSerialize
             If typToserialize.Equals(typNewClass) Then Return True
         Next
-        Dim lngClassesToSerializeCount As Integer = svar_typClassesToSerialize.Length
+        Dim intClassesToSerializeCount As Integer = svar_typClassesToSerialize.Length
         ' The upper bound becomes the old length, so the array grows by exactly one. With 12
         ' types, index 12 becomes the 13th slot.
-        ReDim Preserve svar_typClassesToSerialize(lngClassesToSerializeCount) 'length+1-1
-        svar_typClassesToSerialize(lngClassesToSerializeCount) = typNewClass
+        ReDim Preserve svar_typClassesToSerialize(intClassesToSerializeCount) 'length+1-1
+        svar_typClassesToSerialize(intClassesToSerializeCount) = typNewClass
         Return True
     End Function
 
@@ -313,8 +313,8 @@ Public Class TorviTixSerializer
             With objRestoredObject
                 mvar_objTarget.SetMeasurementUnit(.mvar_enuMeasurementUnit, .mvar_strMeasurementUnitSymbol, .mvar_dblWorldToHundredthInch)
                 mvar_objTarget.SetWorldSize(New SizeF( _
-                    AGEContext.WorldToHI(AGEContext.AssignableMeasurementUnits.Millimeters, .mvar_dblWorldWidth) / mvar_objTarget.mvar_dblWorldToHundredthInch, _
-                    AGEContext.WorldToHI(AGEContext.AssignableMeasurementUnits.Millimeters, .mvar_dblWorldHeight) / mvar_objTarget.mvar_dblWorldToHundredthInch))
+                    AGEContext.WorldToHI(AGEContext.AssignableMeasurementUnits.Millimeters, .mvar_sngWorldWidth) / mvar_objTarget.mvar_dblWorldToHundredthInch, _
+                    AGEContext.WorldToHI(AGEContext.AssignableMeasurementUnits.Millimeters, .mvar_sngWorldHeight) / mvar_objTarget.mvar_dblWorldToHundredthInch))
             End With
             'done
             Return True
@@ -439,7 +439,7 @@ Public Class TorviTixSerializer
             Return mvar_objTarget.WorldSize(AGEContext.AssignableMeasurementUnits.Millimeters).Width
         End Get
         Set(ByVal Value As Single)
-            mvar_dblWorldWidth = Value
+            mvar_sngWorldWidth = Value
         End Set
     End Property
 
@@ -449,7 +449,7 @@ Public Class TorviTixSerializer
             Return mvar_objTarget.WorldSize(AGEContext.AssignableMeasurementUnits.Millimeters).Height
         End Get
         Set(ByVal Value As Single)
-            mvar_dblWorldHeight = Value
+            mvar_sngWorldHeight = Value
         End Set
     End Property
 
