@@ -28,11 +28,11 @@ Public Class BarcodePropertySheet
         ' This keeps the width from Fill in internal units, so Read writes it back only when the
         ' user changed it.
         mvar_sngNarrowLineWidth = objBC.NarrowLineWidth
-        updwNarrowLineWidth.Value = HIToWorld(mvar_enuMeasUnits, mvar_sngNarrowLineWidth)
         ' The allowed range is 0.17 mm to 10 mm, shown in the chosen units. In millimeters the box
         ' runs from 0.170 to 10.000.
         updwNarrowLineWidth.Minimum = HIToWorld(mvar_enuMeasUnits, WorldToHI(AssignableMeasurementUnits.Millimeters, 0.17))
         updwNarrowLineWidth.Maximum = HIToWorld(mvar_enuMeasUnits, WorldToHI(AssignableMeasurementUnits.Millimeters, 10.0))
+        updwNarrowLineWidth.Value = HIToWorld(mvar_enuMeasUnits, mvar_sngNarrowLineWidth)
         updwNarrowLineWidth.UnitLabelText = strUnits
         updwNarrowLineWidth.Enabled = objBC.BarcodeType <> J4L.RBarcode.Rbarcode1D.tbarType.bc_Code93
         chkBarCheckCharacter.Checked = objBC.BarCheckCharacter
@@ -158,6 +158,7 @@ Public Class BarcodePropertySheet
         Try
             barType = GetBarcodeTypeFromCombo()
             ctlBC.BarType = barType
+            updwNarrowLineWidth.Enabled = barType <> J4L.RBarcode.Rbarcode1D.tbarType.bc_Code93
 
             ' Clearing the items sets the index to -1. The sub-type handler then exits, so the
             ' preview keeps its set.
