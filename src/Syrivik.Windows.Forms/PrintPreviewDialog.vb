@@ -39,14 +39,14 @@ Public Class PrintPreviewDialog
                 ' Setting DialogResult closes a modally shown form. Cancel is returned after
                 ' printing, and Retry when the page setup is accepted or the print dialog is
                 ' dismissed.
-                Me.DialogResult = DialogResult.Cancel
+                If Err.Number = 0 Then Me.DialogResult = DialogResult.Cancel Else MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             Case "PrintSetup"
                 Dim intRV As System.Windows.Forms.DialogResult
                 intRV = ThePrintDialog.ShowDialog(Me)
                 If intRV = DialogResult.OK Then
                     Document.PrintController = New System.Drawing.Printing.StandardPrintController
                     Document.Print()
-                    Me.DialogResult = DialogResult.Cancel
+                    If Err.Number = 0 Then Me.DialogResult = DialogResult.Cancel Else MsgBox(Err.Description, MsgBoxStyle.Exclamation)
                 Else
                     Me.DialogResult = DialogResult.Retry
                 End If
