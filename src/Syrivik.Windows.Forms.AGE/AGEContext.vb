@@ -126,6 +126,7 @@ Public Class AGEContext
       ThePanel = objCtl.ThePanel
       PicCanvas = objCtl.PicCanvas
       TextRenderer = objCtl.TextRenderer
+      RemoveHandler Microsoft.Win32.SystemEvents.DisplaySettingsChanged, AddressOf SystemEvents_DisplaySettingsChanged
       AddHandler Microsoft.Win32.SystemEvents.DisplaySettingsChanged, AddressOf SystemEvents_DisplaySettingsChanged
       ' Layout errors while attaching are ignored.
       Try
@@ -764,8 +765,8 @@ Public Class AGEContext
   End Sub
 
   Private Sub DynamicImageNeeded(ByVal sender As AGEDrawableDynamicImageBase)
-    Dim objText As AGEDrawableText
-    Dim objG As Graphics
+    Dim objText As AGEDrawableText = Nothing
+    Dim objG As Graphics = Nothing
     If IsText(sender) Then
       Try
         objText = CType(sender, AGEDrawableText)
@@ -773,9 +774,10 @@ Public Class AGEContext
         ' The handler forwards text pieces only while PrepareTextPieces runs.
         AddHandler objText.TextPieceNeeded, AddressOf TextPieceNeededHandler
         objText.PrepareTextPieces(objG, TextRenderer)
-        RemoveHandler objText.TextPieceNeeded, AddressOf TextPieceNeededHandler
-        objG.Dispose()
       Catch ex As Exception
+      Finally
+        If objText IsNot Nothing Then RemoveHandler objText.TextPieceNeeded, AddressOf TextPieceNeededHandler
+        If objG IsNot Nothing Then objG.Dispose()
       End Try
     Else
       RaiseEvent ImageNeeded(sender)
@@ -788,13 +790,14 @@ Public Class AGEContext
 
     If IsGroup(objDr) Then
       objGr = CType(objDr, AGEDrawableGroup)
-      For Each objDr In objGr.Objects
-        ManageObject(objDr)
+      For Each objMember As AGEDrawable In objGr.Objects
+        ManageObject(objMember)
       Next
     End If
     ' IsSubclassOf excludes the base type itself; groups are handled recursively.
     If objDr.GetType.IsSubclassOf(GetType(AGEDrawableDynamicImageBase)) Then
       objDrDyn = CType(objDr, AGEDrawableDynamicImageBase)
+      RemoveHandler objDrDyn.ImageNeeded, AddressOf DynamicImageNeeded
       AddHandler objDrDyn.ImageNeeded, AddressOf DynamicImageNeeded
       objDrDyn.UpdateImage()
     End If
@@ -1477,6 +1480,8 @@ Public Class AGEContext
           objUndoItem.Drawable.RemoveFirstUndo()
         Next
         mvar_objUndoList.RemoveAt(0)
+        If mvar_intUndoLevel >= 0 Then mvar_intUndoLevel -= 1
+        If mvar_intBookmarkUndoLevel >= 0 AndAlso mvar_intBookmarkUndoLevel <> Integer.MaxValue Then mvar_intBookmarkUndoLevel -= 1
       Loop
       System.GC.Collect()
       RaiseEvent UndoShortened()
@@ -1896,7 +1901,9 @@ case_Selecting:
                   MoveStart(sngHI_X, sngHI_Y)
                 ElseIf blnToggleSelect Then
                   With TextEditBox
-                    TryInternalStructureSelection(New Point(e.X - .Left, e.Y - .Top))
+                    ' The first call moves the editor over the text, so the click is then taken
+                    ' from the editor's new place.
+                    If TryInternalStructureSelection(New Point(0, 0)) Then TryInternalStructureSelection(New Point(e.X - .Left, e.Y - .Top))
                   End With
                 End If
               Case MouseButtons.Right
@@ -2108,7 +2115,7 @@ BreakLabel:
     sngHI_Y = MouseYToHI(e.Y)
     OnMouseUp(e, sngHI_X, sngHI_Y)
     ' Refreshes the hover cursor and grab after the state change.
-    OnMouseMove(e, sngHI_X, sngHI_Y)
+    OnMouseMove(New MouseEventArgs(MouseButtons.None, e.Clicks, e.X, e.Y, e.Delta), sngHI_X, sngHI_Y)
   End Sub
 
   Protected Overridable Sub OnMouseDoubleClick(ByVal e As MouseEventArgs, ByVal sngHI_X As Single, ByVal sngHI_Y As Single)
@@ -2442,6 +2449,7 @@ BreakLabel:
             e.Graphics.DrawLine(objPen, sngX - 3, sngY, sngX + 3, sngY)
           Next
         Next
+        objPen.Dispose()
       End If
       RaiseEvent Paint(Me, sngHundredthInchToPixelX, sngHundredthInchToPixelY, e)
 
