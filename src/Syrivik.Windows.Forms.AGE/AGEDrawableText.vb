@@ -120,7 +120,7 @@ Public Class AGEDrawableText
             RaiseImageNeeded()
             ' Cleared only after the request is raised, so code running during the request
             ' still sees the structure as dirty. GetTextPieces returns False while the flag is
-            ' clear.
+            ' clear and no locked fields exist.
             mvar_blnInternalStructureDirty = False
         End If
     End Sub
@@ -130,7 +130,7 @@ Public Class AGEDrawableText
     '-----------------------------------------------------------------------------------------------------
     Friend Function GetTextPieces(ByVal objTextEdit As AGETextRenderer, Optional ByVal blnUntouchabletext As Boolean = False) As Boolean
         'wenn interne Struktur nicht neu aufgebaut werden muß.....
-        If Not mvar_blnInternalStructureDirty Then Return False
+        If Not mvar_blnInternalStructureDirty AndAlso Not mvar_blnContainsLockedFields Then Return False
         ' wenn TextPieces neu geholt werden müssen.....
         If mvar_blnTextPiecesDirty Then
             ' RTF-Code formatieren
@@ -272,6 +272,9 @@ Public Class AGEDrawableText
                     ' measured region covers the whole display text.
                     Dim arrRegions() As Region = gr.MeasureCharacterRanges(strValue, objPiece.Font, objRc, mvar_objStringFormat)
                     Dim objBounds As RectangleF = arrRegions(0).GetBounds(gr)
+                    For Each objRegion As Region In arrRegions
+                        objRegion.Dispose()
+                    Next
                     ' Position Y berechnen
                     Dim sngBoundsTop As Single = objBounds.Y + objBounds.Height - sngDescent
                     ' Maximalen Ascent ermitteln und Höhe aktualisieren
@@ -314,6 +317,7 @@ Public Class AGEDrawableText
             ' PosY um Höhe der Zeile vergrößern
             sngPosY += sngMaxHeight * objLine.LineSpacing
         Next
+        gr.Restore(objState)
     End Sub
 
     '-----------------------------------------------------------------------------------------------------
@@ -399,7 +403,9 @@ Public Class AGEDrawableText
                 If objPiece.DisplayText.Length <= 0 Then Continue For
                 'für jeden Textbaustein die Werte berechnen
                 ' FixPoint links unten
-                gr.DrawString(objPiece.DisplayText, objPiece.Font, New System.Drawing.SolidBrush(objPiece.ForeColor), objRc.X + objPiece.Location.X, objRc.Y + objPiece.Location.Y, mvar_objStringFormat)
+                Using objBrush As New System.Drawing.SolidBrush(objPiece.ForeColor)
+                    gr.DrawString(objPiece.DisplayText, objPiece.Font, objBrush, objRc.X + objPiece.Location.X, objRc.Y + objPiece.Location.Y, mvar_objStringFormat)
+                End Using
             Next
         Next
         ' alten Clipbereich zurücksetzen

@@ -130,8 +130,9 @@ Public Class AGETests
             Dim objFields As New StringDictionary
             objFields.Add("Name", "[Name]")
             objContext.SetLockedFields(objFields)
+            Dim strName As String = "Mario Rossi"
             AddHandler objContext.TextPieceNeeded, Sub(objPiece As AGETextPiece)
-                                                       If objPiece.Key = "name" Then objPiece.DisplayText = "Mario Rossi"
+                                                       If objPiece.Key = "name" Then objPiece.DisplayText = strName
                                                    End Sub
             Dim objText As New ProbeText With {.RtfText = RtfHello}
             Add(objContext, objText, 10, 10)
@@ -143,6 +144,11 @@ Public Class AGETests
             Assert.True(objText.ContainsKey("Name"))
             ' The pieces follow one another: the field's value pushes the "!" to the right.
             Assert.True(objPieces(2).Location.X > objPieces(1).Location.X + 20)
+
+            ' A new value shows at the next paint, though the text is the same.
+            strName = "Anna Bianchi"
+            objContext.Invalidate() : Application.DoEvents()
+            Assert.Equal("Anna Bianchi", objText.Lines.Single.Pieces(1).DisplayText)
         Finally
             objForm.Dispose()
         End Try
