@@ -35,6 +35,7 @@ Public Class TorviTix
         objAbout.LinkLabelURL.Text = "http://www.vendor.example"
         objAbout.TextBoxDescription.Text = strMessage
         objAbout.ShowDialog()
+        objAbout.Dispose()
     End Sub
 
     Private Sub TorviTix_HandleDestroyed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.HandleDestroyed
@@ -282,7 +283,7 @@ Public Class TorviTixSerializer
             ' only as the empty return value.
             If Diagnostics.Debugger.IsAttached Then
                 If MessageBox.Show(ex.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
-                    MessageBox.Show(ex.InnerException.ToString, "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    MessageBox.Show(IIf(ex.InnerException Is Nothing, ex, ex.InnerException).ToString, "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
             ' An empty string means the save failed.
@@ -321,7 +322,7 @@ Public Class TorviTixSerializer
         Catch ex As Exception
             If Diagnostics.Debugger.IsAttached Then
                 If MessageBox.Show(ex.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
-                    MessageBox.Show(ex.InnerException.ToString, "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    MessageBox.Show(IIf(ex.InnerException Is Nothing, ex, ex.InnerException).ToString, "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
             ' False means the load failed. Properties already set on the target before the
