@@ -241,7 +241,7 @@ End Class
         Catch e As Exception
             If Diagnostics.Debugger.IsAttached Then
                 If MessageBox.Show(e.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                    MessageBox.Show(e.InnerException.ToString, "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show(IIf(e.InnerException Is Nothing, e, e.InnerException).ToString, "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
             SaveToXmlString = ""
@@ -268,7 +268,7 @@ End Class
         Catch e As Exception
             If Diagnostics.Debugger.IsAttached Then
                 If MessageBox.Show(e.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                    MessageBox.Show(e.InnerException.ToString, "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show(IIf(e.InnerException Is Nothing, e, e.InnerException).ToString, "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
             LoadFromXmlString = Nothing
