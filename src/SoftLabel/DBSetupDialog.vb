@@ -204,18 +204,19 @@ Public Class DBSetupDialog
             ' Passed to the driver as an extra connection-string keyword.
             myConnectionStringBuilder("Trusted_Connection") = "yes"
 
-            Dim oConn As New OdbcConnection(myConnectionStringBuilder.ConnectionString)
-            oConn.Open()
+            Using oConn As New OdbcConnection(myConnectionStringBuilder.ConnectionString)
+                oConn.Open()
 
-            Dim oTable As New DataTable
-            ' Mono's ODBC has no schema collections: the standard catalog view lists the tables then.
-            Try : oTable = oConn.GetSchema("Tables") : Catch
-                Dim oAdapter As New OdbcDataAdapter("SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_TYPE = 'BASE TABLE' AND TABLE_SCHEMA NOT IN ('information_schema', 'pg_catalog')", oConn) : oAdapter.Fill(oTable) : End Try
-            For Each oRow As DataRow In oTable.Rows
-                cboTableName.Items.Add(oRow.Item("TABLE_NAME"))
-            Next
+                Dim oTable As New DataTable
+                ' Mono's ODBC has no schema collections: the standard catalog view lists the tables then.
+                Try : oTable = oConn.GetSchema("Tables") : Catch
+                    Dim oAdapter As New OdbcDataAdapter("SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_TYPE = 'BASE TABLE' AND TABLE_SCHEMA NOT IN ('information_schema', 'pg_catalog')", oConn) : oAdapter.Fill(oTable) : End Try
+                For Each oRow As DataRow In oTable.Rows
+                    cboTableName.Items.Add(oRow.Item("TABLE_NAME"))
+                Next
 
-            oConn.Close()
+                oConn.Close()
+            End Using
             If cboTableName.Items.Count <= 0 Then
                 MsgBox(ResourceManager.Translate("DB_Empty", "Il Database selezionato non contiene tabelle accessibili") & ".", MsgBoxStyle.Exclamation)
             End If
