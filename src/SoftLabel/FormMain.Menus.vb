@@ -285,58 +285,61 @@ SHOW_MANAGER:
                     .PrintStartRecord = .DBLinkCurrentRecord
                     .PrintEndRecord = .DBLinkCurrentRecord
                 End If
-                .InitDraw(False, 0, Nothing)
+                Try
+                    .InitDraw(False, 0, Nothing)
 
-                With .Page
-                    Dim image As New Bitmap(640, 640)
-                    Dim g As Graphics = Graphics.FromImage(image)
-                    g.Clear(Color.White)
-                    g.SmoothingMode = SmoothingMode.AntiAlias
+                    With .Page
+                        Dim image As New Bitmap(640, 640)
+                        Dim g As Graphics = Graphics.FromImage(image)
+                        g.Clear(Color.White)
+                        g.SmoothingMode = SmoothingMode.AntiAlias
 
-                    ' The page is fitted into the 640x640 square at its own aspect ratio. For a
-                    ' 400x200 hundredths-of-inch page, ratio1 is 1.6 and ratio2 is 3.2, so both
-                    ' become 1.6 and the image is shifted down by (640 - 320) / 2 = 160 pixels.
-                    Dim ratio1 As Single = image.Width / .HundredthInchSize.Width
-                    Dim ratio2 As Single = image.Height / .HundredthInchSize.Height
-                    If ratio1 < ratio2 Then
-                        ratio2 = ratio1
-                        ' The translation is applied before ScaleTransform, so the centering
-                        ' offset is in bitmap pixels, not page units.
-                        g.TranslateTransform(0, (image.Height - ratio2 * .HundredthInchSize.Height) / 2)
-                    Else
-                        ratio1 = ratio2
-                        g.TranslateTransform((image.Width - ratio1 * .HundredthInchSize.Width) / 2, 0)
+                        ' The page is fitted into the 640x640 square at its own aspect ratio. For a
+                        ' 400x200 hundredths-of-inch page, ratio1 is 1.6 and ratio2 is 3.2, so both
+                        ' become 1.6 and the image is shifted down by (640 - 320) / 2 = 160 pixels.
+                        Dim ratio1 As Single = image.Width / .HundredthInchSize.Width
+                        Dim ratio2 As Single = image.Height / .HundredthInchSize.Height
+                        If ratio1 < ratio2 Then
+                            ratio2 = ratio1
+                            ' The translation is applied before ScaleTransform, so the centering
+                            ' offset is in bitmap pixels, not page units.
+                            g.TranslateTransform(0, (image.Height - ratio2 * .HundredthInchSize.Height) / 2)
+                        Else
+                            ratio1 = ratio2
+                            g.TranslateTransform((image.Width - ratio1 * .HundredthInchSize.Width) / 2, 0)
+                        End If
+                        g.ScaleTransform(ratio1, ratio2)
+                        .Draw(g, True)
+
+                        ' A Light activation level or ForceDisablePrint overlays the nag drawing on
+                        ' the image that goes to LightScribe.
+                        If My.Settings.ActivationLevel = My.MySettings.ActivationLevels.Light Or My.Settings.ForceDisablePrint Then prj.DrawNag(g)
+
+                        g.Dispose()
+
+                        ' GetTempFileName already creates an empty file under the returned name, so
+                        ' the bitmap is written to a second file with ".bmp" appended, and
+                        ' ShowPrintOptions receives that path.
+                        Dim sTempFile As String = System.IO.Path.GetTempFileName + ".bmp"
+                        image.Save(sTempFile, ImageFormat.Bmp)
+                        image.Dispose()
+
+                        Syrivik.Drawing.Printing.LightScribe.ShowPrintOptions(sTempFile, True)
+
+                    End With
+
+                Finally
+                    'Ripristino valori originali
+                    .PrintStartPosition = oldStartPos
+                    .PrintMasterOnly = masterOnly
+                    .PrintCurrentOnly = currentOnly
+                    .PrintBySheets = printBySheets
+                    .PrintNumSeries = numSeries
+                    If .UseDBLink Then
+                        .PrintStartRecord = startRecord
+                        .PrintEndRecord = endRecord
                     End If
-                    g.ScaleTransform(ratio1, ratio2)
-                    .Draw(g, True)
-
-                    ' A Light activation level or ForceDisablePrint overlays the nag drawing on
-                    ' the image that goes to LightScribe.
-                    If My.Settings.ActivationLevel = My.MySettings.ActivationLevels.Light Or My.Settings.ForceDisablePrint Then prj.DrawNag(g)
-
-                    g.Dispose()
-
-                    ' GetTempFileName already creates an empty file under the returned name, so
-                    ' the bitmap is written to a second file with ".bmp" appended, and
-                    ' ShowPrintOptions receives that path.
-                    Dim sTempFile As String = System.IO.Path.GetTempFileName + ".bmp"
-                    image.Save(sTempFile, ImageFormat.Bmp)
-                    image.Dispose()
-
-                    Syrivik.Drawing.Printing.LightScribe.ShowPrintOptions(sTempFile, True)
-
-                End With
-
-                'Ripristino valori originali
-                .PrintStartPosition = oldStartPos
-                .PrintMasterOnly = masterOnly
-                .PrintCurrentOnly = currentOnly
-                .PrintBySheets = printBySheets
-                .PrintNumSeries = numSeries
-                If .UseDBLink Then
-                    .PrintStartRecord = startRecord
-                    .PrintEndRecord = endRecord
-                End If
+                End Try
             End With
 
         Catch ex As Exception
@@ -428,6 +431,7 @@ SHOW_MANAGER:
     ' <twain>
 
     Public Sub StartScan()
+        If Me.TheTwain Is Nothing Then Return
         Me.TheTwain.Acquire()
     End Sub
 
@@ -436,6 +440,7 @@ SHOW_MANAGER:
     End Sub
 
     Private Sub m_menuItemTwainSource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If Me.TheTwain Is Nothing Then Return
         Me.TheTwain.SelectSource()
     End Sub
 
@@ -563,6 +568,7 @@ SHOW_MANAGER:
     Private Sub FontFamilyToolStripComboBox_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles FontFamilyToolStripComboBox.DropDownClosed
         ' The font is applied when the list closes, using the combo's current text, and needs an
         ' active FormProject.
+        If Me.ActiveMdiChild Is Nothing Then Return
         DirectCast(Me.ActiveMdiChild, FormProject).SetSelectionFontFamily(Me.FontFamilyToolStripComboBox.Text)
     End Sub
 End Class
