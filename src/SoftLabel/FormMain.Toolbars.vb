@@ -22,6 +22,7 @@ Partial Public Class FormMain
     ''' changes made while it is open.
     ''' </summary>
     Private Sub FontSizeToolStripComboBox_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles FontSizeToolStripComboBox.DropDownClosed
+        If ActiveMdiChild Is Nothing OrElse FontSizeToolStripComboBox.SelectedItem Is Nothing Then Return
         CType(ActiveMdiChild, FormProject).SetSelectionFontSize(Val(FontSizeToolStripComboBox.SelectedItem.ToString))
     End Sub
 
@@ -60,7 +61,7 @@ Partial Public Class FormMain
 
     Private Sub LineSpacingToolStripComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LineSpacingToolStripComboBox.SelectedIndexChanged
         If ActiveMdiChild Is Nothing Then Return
-        If Not Me.FontSizeToolStripComboBox.DroppedDown Then
+        If Not Me.LineSpacingToolStripComboBox.DroppedDown Then
             'gestione interruzione sub imprevisto : ERRORE NON GRAVE
             On Error Resume Next
             CType(ActiveMdiChild, FormProject).SetSelectionLineSpacing(CSng(LineSpacingToolStripComboBox.SelectedItem.ToString))
