@@ -655,6 +655,7 @@ Public Class FormProject
             If sngY >= 0 And sngY <= szf.Height Then
                 e.Graphics.DrawLine(objPen, 0, sngY, szf.Width, sngY)
             End If
+            objPen.Dispose()
 
         End With
 
@@ -882,6 +883,7 @@ Public Class FormProject
                 sngY += objR.Height
                 gr.DrawLine(objPen, sngX, 0, sngX, objSz.Height)
                 gr.DrawLine(objPen, 0, sngY, objSz.Width, sngY)
+                objPen.Dispose()
             Catch ex As Exception
             End Try
         End If
