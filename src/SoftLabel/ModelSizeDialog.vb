@@ -204,10 +204,10 @@ Public Class ModelSizeDialog
                     TheErrorProvider.SetError(lblStatus, lblStatus.Text)
                     Return
                 End If
-                ' Margins are checked against the printable origin, and the label block against
-                ' the printable size.
+                ' Margins are checked against the printable origin, and the end of the label block
+                ' against the printable right and bottom edges.
                 If PageMargins.Width < rectPrintableArea.Left OrElse PageMargins.Height < rectPrintableArea.Top OrElse _
-                    PageWorkAreaW > rectPrintableArea.Width OrElse PageWorkAreaH > rectPrintableArea.Height Then
+                    PageMargins.Width + PageWorkAreaW > rectPrintableArea.Right OrElse PageMargins.Height + PageWorkAreaH > rectPrintableArea.Bottom Then
                     lblStatus.Text = Syrivik.Resources.ResourceManager.Translate("Model_OutOfPage", "Sulla stampante attuale, l'area stampabile del formato pagina prescelto è insufficiente")
                     TheErrorProvider.SetError(lblStatus, lblStatus.Text)
                     Return
