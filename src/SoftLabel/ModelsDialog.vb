@@ -383,8 +383,8 @@ Public Class ModelsDialog
                     ' Il Modello lo carico esternamente
                     strXML = ModelsManager.GetXmlRepresentation(strCode, blnStandard)
                     mvar_objProject = ProjectContext.LoadFromXmlString(strXML, TheGraphicsEditor, True)
-                    ' Assigned only after the load succeeds, so a failed load keeps the previous
-                    ' code and the model is loaded again on the next selection.
+                    ' Assigned only after the load succeeds; a failed load clears the code, so the
+                    ' model is loaded again on the next selection.
                     mvar_strCode = strCode
                     Try
                         mvar_strDescription = lvwModelli.SelectedItems.Item(0).SubItems(2).Text
@@ -412,6 +412,9 @@ Public Class ModelsDialog
                 linkModificaDescr.Enabled = Not (mvar_blnStandard)
                 Exit Sub
             Catch ex As Exception
+                Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
+                mvar_strCode = ""
+                mvar_strDescription = ""
             End Try
         End If
         ' =======================================================================
