@@ -217,6 +217,10 @@ Public Class ModelsManager
     Commit()
 
     ' Genera i modelli standard
+    If svar_objFileBasedResourceManager IsNot Nothing Then
+      svar_objFileBasedResourceManager.ReleaseAllResources()
+      svar_objFileBasedResourceManager = Nothing
+    End If
     Dim objWriter As New System.Resources.ResourceWriter(ModelsDirectory() & "StandardModels.resources")
 
     For Each objRow In CustomModelsDataSet.Tables("Categories").Rows
@@ -315,8 +319,8 @@ errLoadStandard:
 
       ' Ricarica il CustomModelsDataSet per pulirlo
       CustomModelsDataSet = New DataSet()
-      ' An empty path always fails to read, which leaves an empty data set built from the schema.
-      Init(CustomModelsDataSet, "")
+      ' The custom models are read again from disk, as after SaveCustomAsStandard.
+      Init(CustomModelsDataSet, CustomModelsXmlFilePath)
 
       LoadCustomFromStandard = False
     End If
@@ -460,6 +464,7 @@ errLoadStandard:
       Try
         CustomModelsDataSet.WriteXml(objSW, XmlWriteMode.WriteSchema)
       Catch ex As Exception
+        Return False
       Finally
         objSW.Close()
         objScs.Close()

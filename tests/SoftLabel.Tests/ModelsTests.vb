@@ -183,6 +183,14 @@ Public Class ModelsTests
         Assert.Equal(strXml, CStr(objRow("XmlRepresentation")))
         Assert.Equal("Folders", CStr(ModelsManager.CustomModelsDataSet.Tables("Categories").Rows(0)("Name")))
         Assert.Equal(1, ReadModelsFile(ModelsManager.CustomModelsXmlFilePath).Tables("Models").Rows.Count)
+
+        ' A file that is no models database is refused, and the custom models stay.
+        Dim strBadFile As String = Path.Combine(strDirectory, "StandardModels_V_3.dat")
+        File.WriteAllText(strBadFile, "no models here")
+        Dim blnLoaded As Boolean = True
+        WithDialogs(Sub() blnLoaded = ModelsManager.LoadCustomFromStandard(strBadFile, True), Sub(objForm) objForm.Close())
+        Assert.False(blnLoaded)
+        Assert.Equal(1, ModelsManager.CustomModelsCount)
     End Sub
 
 End Class
