@@ -80,7 +80,8 @@ Partial Friend Class MyApplication
         Dim fi As IO.FileInfo
 
         strLang = System.IO.Path.GetFileNameWithoutExtension(My.Settings.HelpFile)
-        strLang = System.IO.Path.GetExtension(strLang)
+        Dim intPos As Integer = strLang.LastIndexOf("_"c)
+        If intPos >= 0 Then strLang = strLang.Substring(intPos) Else strLang = String.Empty
         Do
             strFile = System.IO.Path.GetDirectoryName(My.Settings.HelpFile) & "\Distributor" & strLang & ".chm"
             fi = New IO.FileInfo(strFile)
@@ -160,14 +161,18 @@ Partial Friend Class MyApplication
         ' If file not exist, search file with only the "Language"
         If Not blnExist Then
             If Not String.IsNullOrEmpty(strCulture) Then
-                Dim tmp_culture As New System.Globalization.CultureInfo(strCulture)
-                If Not tmp_culture.IsNeutralCulture Then
+                Try
+                    Dim tmp_culture As New System.Globalization.CultureInfo(strCulture)
+                    If Not tmp_culture.IsNeutralCulture Then
 
-                    strFile = strStartUp & "_" & tmp_culture.TwoLetterISOLanguageName & ".chm"
-                    fi = New IO.FileInfo(strFile)
-                    blnExist = fi.Exists
+                        strFile = strStartUp & "_" & tmp_culture.TwoLetterISOLanguageName & ".chm"
+                        fi = New IO.FileInfo(strFile)
+                        blnExist = fi.Exists
 
-                End If
+                    End If
+                Catch ex As ArgumentException
+                    ' Use the default help file
+                End Try
             End If
 
             If Not blnExist Then
