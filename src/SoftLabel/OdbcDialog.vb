@@ -93,8 +93,11 @@ Public Class OdbcDialog
     Private Sub btnNuova_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNuova.Click
         Try
             Dim objShell As Shell = New Shell32.Shell
-            objShell.ControlPanelItem("odbccp32.cpl")
-            objShell.ControlPanelItem("odbcad32.exe")
+            Try
+                objShell.ControlPanelItem("odbccp32.cpl")
+            Catch
+                objShell.ControlPanelItem("odbcad32.exe")
+            End Try
         Catch ex As Exception
             MsgBox(ResourceManager.Translate("MAIN_NotImplemented", "Funzione non disponibile") & "." & vbCrLf & vbCrLf & ex.Message)
             Return
