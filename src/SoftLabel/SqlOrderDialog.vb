@@ -97,7 +97,7 @@ Public Class SqlOrderDialog
             cmbSqlOp.Items.Add(New SqlOrderDirectionValue(enuOp).ToString)
         Next
 
-        arrTokens = strOrderBy.Split(","c)
+        arrTokens = strOrderBy.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
         intCount = arrTokens.Length
 
         TheGrid.Rows.Clear()
@@ -207,7 +207,8 @@ Public Class SqlOrderDialog
                 TheGrid_SomethingChanged()
             End If
         Catch ex As Exception
-
+            mvar_blnHaltRecursion = False
+            TheGrid_SomethingChanged()
         End Try
     End Sub
 
@@ -226,7 +227,8 @@ Public Class SqlOrderDialog
                 TheGrid_SomethingChanged()
             End If
         Catch ex As Exception
-
+            mvar_blnHaltRecursion = False
+            TheGrid_SomethingChanged()
         End Try
     End Sub
 
@@ -241,7 +243,8 @@ Public Class SqlOrderDialog
                 TheGrid_SomethingChanged()
             End If
         Catch ex As Exception
-
+            mvar_blnHaltRecursion = False
+            TheGrid_SomethingChanged()
         End Try
     End Sub
 

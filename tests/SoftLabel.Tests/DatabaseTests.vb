@@ -202,6 +202,17 @@ Public Class DatabaseTests
         End Using
         Assert.Equal("name DESC, price", strShown)
         Assert.Equal("name DESC, price", strOrder)
+
+        ' With no order yet, the grid holds only its new-row line, so OK isn't refused.
+        Dim intRows As Integer = -1
+        Using objDialog As New SqlOrderDialog
+            AddHandler objDialog.Shown, Sub()
+                                            intRows = objDialog.TheGrid.RowCount
+                                            objDialog.Cancel_Button.PerformClick()
+                                        End Sub
+            objDialog.Manage("", objTable.Columns)
+        End Using
+        Assert.Equal(1, intRows)
     End Sub
 
     <Fact>
