@@ -245,7 +245,8 @@ Public Class SqlFilterDialog
                 TheGrid_SomethingChanged()
             End If
         Catch ex As Exception
-
+            mvar_blnHaltRecursion = False
+            TheGrid_SomethingChanged()
         End Try
     End Sub
 
@@ -270,7 +271,8 @@ Public Class SqlFilterDialog
                 TheGrid_SomethingChanged()
             End If
         Catch ex As Exception
-
+            mvar_blnHaltRecursion = False
+            TheGrid_SomethingChanged()
         End Try
     End Sub
 
@@ -288,7 +290,8 @@ Public Class SqlFilterDialog
                 TheGrid_SomethingChanged()
             End If
         Catch ex As Exception
-
+            mvar_blnHaltRecursion = False
+            TheGrid_SomethingChanged()
         End Try
     End Sub
 
