@@ -62,7 +62,7 @@ Public Class PrinterScaling
 		Catch expError As Exception
 			If Debugger.IsAttached = True Then
 				If MessageBox.Show(expError.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-					MessageBox.Show(expError.InnerException.ToString(), "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+					MessageBox.Show(IIf(expError.InnerException Is Nothing, expError, expError.InnerException).ToString(), "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 				End If
 			End If
 			' An empty string signals that saving failed.
@@ -83,7 +83,7 @@ Public Class PrinterScaling
 				' Empty input fails quietly, with no dialog.
 				If strXml <> "" Then
 					If MessageBox.Show(expError.Message & vbCrLf & "Show internal error?", "Save Error", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-						MessageBox.Show(expError.InnerException.ToString(), "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+						MessageBox.Show(IIf(expError.InnerException Is Nothing, expError, expError.InnerException).ToString(), "Internal Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 					End If
 				End If
 			End If
