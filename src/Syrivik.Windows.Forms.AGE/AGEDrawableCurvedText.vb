@@ -201,7 +201,9 @@ Imports J4L.RBarcode
         For Each objLine In mvar_objTextLines
 
             For Each objPiece In objLine.Pieces
-                gr.FillPath(New SolidBrush(objPiece.ForeColor), objPiece.Path)
+                Using objBrush As New SolidBrush(objPiece.ForeColor)
+                    gr.FillPath(objBrush, objPiece.Path)
+                End Using
             Next
         Next
         gr.Restore(save)
