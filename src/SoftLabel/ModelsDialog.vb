@@ -262,12 +262,12 @@ Public Class ModelsDialog
                 objTable = ModelsManager.StandardModelsDataSet.Tables("Models")
                 ' Standard rows are taken with Type 2 and custom rows with Type 1. optCustom hides
                 ' the standard ones and optStandard hides the custom ones.
-                FillModels(objTable, strCond & "Type = 2", True)
+                FillModels(objTable, strCond & "Type = " & ModelType.MT_Standard, True)
             End If
             If Not optStandard.Checked Then
                 ' Ora carico i Modelli Personalizzati
                 objTable = ModelsManager.CustomModelsDataSet.Tables("Models")
-                FillModels(objTable, strCond & "Type = 1", False)
+                FillModels(objTable, strCond & "Type = " & ModelType.MT_Custom, False)
             End If
         Catch ex As Exception
             ' Non faccio niente, i Modelli non sono ancora pronti
