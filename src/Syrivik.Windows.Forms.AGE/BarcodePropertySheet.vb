@@ -81,12 +81,12 @@ Public Class BarcodePropertySheet
             bRead = True
         End If
 
-        If objBC.BarCode128Set <> CType(ctlBC.BarCode128Set, Integer) Then
-            objBC.BarCode128Set = CType(ctlBC.BarCode128Set, Integer)
+        If objBC.BarCode128Set <> ctlBC.BarCode128Set Then
+            objBC.BarCode128Set = ctlBC.BarCode128Set
             bRead = True
         End If
 
-        If CType(objBC.BarUPCESytem, Integer) <> CType(ctlBC.BarUPCESytem, Integer) Then
+        If objBC.BarUPCESytem <> ctlBC.BarUPCESytem Then
             objBC.BarUPCESytem = ctlBC.BarUPCESytem
             bRead = True
         End If
@@ -163,8 +163,8 @@ Public Class BarcodePropertySheet
             ' Clearing the items sets the index to -1. The sub-type handler then exits, so the
             ' preview keeps its set.
             Me.cboSubType.Items.Clear()
-            Select Case CType(barType, Integer)
-                Case CType(J4L.RBarcode.Rbarcode1D.tbarType.bc_Code128, Integer)
+            Select Case barType
+                Case J4L.RBarcode.Rbarcode1D.tbarType.bc_Code128
                     lblSubType.Enabled = True
                     cboSubType.Enabled = True
                     cboSubType.Items.Add("A")
@@ -173,7 +173,7 @@ Public Class BarcodePropertySheet
                     ' Selecting here raises the sub-type handler, which writes the same value back
                     ' to the preview.
                     cboSubType.SelectedIndex = ctlBC.BarCode128Set
-                Case CType(J4L.RBarcode.Rbarcode1D.tbarType.bc_UPCE, Integer)
+                Case J4L.RBarcode.Rbarcode1D.tbarType.bc_UPCE
                     lblSubType.Enabled = True
                     cboSubType.Enabled = True
                     cboSubType.Items.Add("0")
@@ -184,8 +184,8 @@ Public Class BarcodePropertySheet
                     cboSubType.Enabled = False
             End Select
 
-            Select Case CType(barType, Integer)
-                Case CType(J4L.RBarcode.Rbarcode1D.tbarType.bc_CODABAR, Integer)
+            Select Case barType
+                Case J4L.RBarcode.Rbarcode1D.tbarType.bc_CODABAR
                     lblStartChar.Enabled = True
                     cboStartChar.Enabled = True
                     cboStartChar.SelectedIndex = Asc(ctlBC.BarCODABARStartChar) - 65 'Converto A-B-C-D in 0,1,2,3
@@ -200,12 +200,12 @@ Public Class BarcodePropertySheet
                     cboStopChar.Enabled = False
             End Select
 
-            Select Case CType(barType, Integer)
-                Case CType(J4L.RBarcode.Rbarcode1D.tbarType.bc_UPCA, Integer), _
-                        CType(J4L.RBarcode.Rbarcode1D.tbarType.bc_EAN13, Integer), _
-                        CType(J4L.RBarcode.Rbarcode1D.tbarType.bc_EAN8, Integer), _
-                        CType(J4L.RBarcode.Rbarcode1D.tbarType.bc_UPCE, Integer), _
-                        CType(J4L.RBarcode.Rbarcode1D.tbarType.bc_Code93, Integer)
+            Select Case barType
+                Case J4L.RBarcode.Rbarcode1D.tbarType.bc_UPCA, _
+                        J4L.RBarcode.Rbarcode1D.tbarType.bc_EAN13, _
+                        J4L.RBarcode.Rbarcode1D.tbarType.bc_EAN8, _
+                        J4L.RBarcode.Rbarcode1D.tbarType.bc_UPCE, _
+                        J4L.RBarcode.Rbarcode1D.tbarType.bc_Code93
 
                     ' Text on top is not offered for these types. Below is selected before the
                     ' button is disabled so that the disabled option does not stay checked.
