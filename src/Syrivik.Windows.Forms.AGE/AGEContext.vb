@@ -854,7 +854,7 @@ Public Class AGEContext
     RaiseEvent ObjectAdded(objDr)
   End Sub
 
-  Private Function TryInternalStructureSelection(ByVal objPos As Point) As Boolean
+  Private Function TryInternalStructureSelection(ByVal objPos As Point, Optional ByVal blnCanvasPoint As Boolean = False) As Boolean
     Dim intCharIndex As Integer
     Dim objDrText As AGEDrawableText
     Dim objTextEdit As AGERichTextBox
@@ -869,6 +869,8 @@ Public Class AGEContext
     ' While ghosted, the object is drawn under the overlaid editor.
     objDrText.IsGhost = True
     AdjustTextEditBox(objTextEdit, CType(SelectedObjects(0), AGEDrawableText), mvar_dblZoomFactor, True)
+    ' A point on the canvas is taken from the editor's place, now that it stands over the text.
+    If blnCanvasPoint Then objPos.Offset(-objTextEdit.Left, -objTextEdit.Top)
     objTextEdit.SelectionLength = 0
     intCharIndex = objTextEdit.GetCharIndexFromPosition(objPos)
     ' GetCharIndexFromPosition gives the last character for clicks past the end; a click right
@@ -1900,11 +1902,7 @@ case_Selecting:
                 If mvar_enuActiveGrab = GrabHandle.Body Then
                   MoveStart(sngHI_X, sngHI_Y)
                 ElseIf blnToggleSelect Then
-                  With TextEditBox
-                    ' The first call moves the editor over the text, so the click is then taken
-                    ' from the editor's new place.
-                    If TryInternalStructureSelection(New Point(0, 0)) Then TryInternalStructureSelection(New Point(e.X - .Left, e.Y - .Top))
-                  End With
+                  TryInternalStructureSelection(e.Location, True)
                 End If
               Case MouseButtons.Right
             End Select
