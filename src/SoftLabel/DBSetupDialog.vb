@@ -214,8 +214,6 @@ Public Class DBSetupDialog
                 For Each oRow As DataRow In oTable.Rows
                     cboTableName.Items.Add(oRow.Item("TABLE_NAME"))
                 Next
-
-                oConn.Close()
             End Using
             If cboTableName.Items.Count <= 0 Then
                 MsgBox(ResourceManager.Translate("DB_Empty", "Il Database selezionato non contiene tabelle accessibili") & ".", MsgBoxStyle.Exclamation)
