@@ -30,6 +30,8 @@ Imports System.Xml.Serialization
                     objDr.RotationAngle = Value
                 End If
             Next
+            ' The children have turned, so the group box is rebuilt from them.
+            RecalculateBounds()
         End Set
     End Property
 

@@ -117,6 +117,14 @@ Public Class AGETests
             Assert.True(objContext.Ungroup())
             Assert.Equal({GetType(AGEDrawableRectangle), GetType(AGEDrawableEllipse)}, objContext.AllObjects.Cast(Of Object).Select(Function(o) o.GetType))
             Assert.Equal(New PointF(15, 17), CType(objContext.AllObjects(0), AGEDrawable).Location)
+
+            ' A turned group of two is as tall as its turned members.
+            objContext.SelectObject(objContext.AllObjects(0)) : objContext.SelectObject(objContext.AllObjects(1), False)
+            Assert.True(objContext.Group())
+            objContext.RotationAngle = 90
+            Dim objGroup As AGEDrawableGroup = objContext.AllObjects(0)
+            Dim arrCorners As IEnumerable(Of PointF) = objGroup.Objects.Cast(Of AGEDrawable).SelectMany(Function(d) d.BoundingPolygon)
+            Assert.Equal(arrCorners.Max(Function(p) p.Y) - arrCorners.Min(Function(p) p.Y), objGroup.Height, 3)
         Finally
             objForm.Dispose()
         End Try
