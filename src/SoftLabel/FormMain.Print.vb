@@ -237,12 +237,13 @@ Partial Public Class FormMain
         objPS = PrinterScaling.LoadFromXmlString(My.Settings.PrinterScaling)
         If Not objPS Is Nothing Then objPSI = objPS.Item(ThePrintDocument.PrinterSettings.PrinterName)
 
-        ' Set before the dialog, because showing the preview triggers BeginPrint.
+repeat:
+        ' Set before each dialog, because showing the preview triggers BeginPrint, which resets
+        ' the preview flag.
         mvar_blnPreview = True
         mvar_objPSI = objPSI
         mvar_blnCalibration = False
 
-repeat:
         Dim objForm As New Syrivik.Windows.Forms.PrintPreviewDialog
         With New Syrivik.Windows.Forms.FormPositionSerializer(objForm, "PrintPreviewDialog")
             objForm.Icon = Me.Icon

@@ -61,17 +61,25 @@ Public Class PrintTests
     End Function
 
     ''' <summary>
+    ''' The main window, shown, with strFile open in it.
+    ''' </summary>
+    Private Shared Function OpenInMain(ByVal strFile As String) As FormMain
+        Global.SoftLabel.My.MySettings.Default.AutoNewProject = False
+        Dim frm As New FormMain
+        frm.Show()
+        Application.DoEvents()
+        frm.OpenDocument(strFile)
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    ''' <summary>
     ''' Opens strFile in the main window and prints it directly, the pages going to images, or
     ''' with blnToPdf to the printer "PDF".
     ''' </summary>
     Private Shared Function PrintProject(ByVal strFile As String, Optional ByVal blnToPdf As Boolean = False) As PrintResult
         Dim objResult As New PrintResult
-        Global.SoftLabel.My.MySettings.Default.AutoNewProject = False
-        Using frm As New FormMain
-            frm.Show()
-            Application.DoEvents()
-            frm.OpenDocument(strFile)
-            Application.DoEvents()
+        Using frm As FormMain = OpenInMain(strFile)
             Dim objView As FormProject = CType(frm.ActiveMdiChild, FormProject)
             objResult.Project = objView.Project
             For Each objCard As AGEContext In objView.Project.Context
@@ -225,6 +233,30 @@ Public Class PrintTests
                 Assert.True(objWords.Exists(Function(w) w.Key = objWord.Key AndAlso objTop.Contains(w.Value)), objWord.Key & " on the label at " & objPosition.ToString)
             Next
         Next
+    End Sub
+
+    <Fact>
+    Public Sub PreviewOpenedAgainByRetry_StaysAPreview_AndRemembersNoSerialNumber()
+        Dim strFile As String = MakeProject("[SN]", _
+            Sub(p)
+                p.SerialNumberInitialValue = 7
+                p.RememberLastSerialNumber = True
+            End Sub)
+        Using frm As FormMain = OpenInMain(strFile)
+            Dim objView As FormProject = CType(frm.ActiveMdiChild, FormProject)
+            Dim intShown As Integer = 0
+            ' The first preview is left with Retry, as after a page setup; the second is closed.
+            ModelsTests.WithDialogs(Sub() frm.PrintPreview(), _
+                Sub(objForm)
+                    If Not TypeOf objForm Is Syrivik.Windows.Forms.PrintPreviewDialog Then Return
+                    intShown += 1
+                    objForm.DialogResult = If(intShown = 1, DialogResult.Retry, DialogResult.Cancel)
+                End Sub)
+            Assert.Equal(2, intShown)
+            Assert.Equal(7, objView.Project.SerialNumberInitialValue)
+            objView.Document.Modified = False
+            frm.Close()
+        End Using
     End Sub
 
     <Fact>
